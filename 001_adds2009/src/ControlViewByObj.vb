@@ -1,7 +1,6 @@
 Option Compare Text
 Imports System
 Imports acadApp = Autodesk.AutoCAD.ApplicationServices.Application
-Imports Microsoft.VisualBasic
 Imports Autodesk.AutoCAD.ApplicationServices
 Imports Autodesk.AutoCAD.EditorInput
 Imports Autodesk.AutoCAD.DatabaseServices
@@ -154,7 +153,7 @@ Public Class ControlViewByObj
             ' ends it without changes.
             If myList.Count > 0 Then
                 Dim id As ObjectId
-                Dim myAppPane As adds2009.AppPane
+                Dim myAppPane As Global.adds2009.AppPane
                 Try
                     Dim myCheckBox As System.Windows.Forms.CheckBox = CType(sender, System.Windows.Forms.CheckBox)
                     For Each id In myList

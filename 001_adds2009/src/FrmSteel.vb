@@ -4,9 +4,9 @@ Imports System.Xml
 Imports Autodesk.AutoCAD.Geometry
 Imports Autodesk.AutoCAD.DatabaseServices
 
-Imports adds2009.adds.SysVar
-Imports adds2009.adds.Tools
-Imports adds2009.adds.Message
+Imports adds.SysVar
+Imports adds.Tools
+Imports adds.Message
 
 ''' <summary>
 ''' Dialog that draws H-beam or pipe sections, or writes the member name as text or a leader. Each

@@ -159,7 +159,7 @@ Module Module1
                 End If
                 If blnPSDirExists Then
                     Dim StrCopyFrom As String
-                    Dim StrPSFile As String = Path.Combine(strAddsLocation, "UserDataCache\Plot Styles\A1.ctb")
+                    Dim StrPSFile As String = Path.Combine(strAddsLocation, "UserDataCache/Plot Styles/A1.ctb")
                     StrCopyFrom = Path.Combine(strPSDir, "A1.ctb")
                     If Not File.Exists(StrCopyFrom) Then
                         Try
@@ -168,7 +168,7 @@ Module Module1
                             ErrMessage("A1.ctb のコピーができません")
                         End Try
                     End If
-                    StrPSFile = Path.Combine(strAddsLocation, "UserDataCache\Plot Styles\A3.ctb")
+                    StrPSFile = Path.Combine(strAddsLocation, "UserDataCache/Plot Styles/A3.ctb")
                     StrCopyFrom = Path.Combine(strPSDir, "A3.ctb")
                     If Not File.Exists(StrCopyFrom) Then
                         Try
@@ -193,7 +193,7 @@ Module Module1
 
                 If blnTemplateDirExists Then
                     Dim StrCopyFrom As String
-                    Dim StrTempPath As String = Path.Combine(strAddsLocation, "UserDataCache\Template\adds.dwt")
+                    Dim StrTempPath As String = Path.Combine(strAddsLocation, "UserDataCache/Template/adds.dwt")
                     StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds.dwt")
                     If Not File.Exists(StrCopyFrom) Then
                         Try
@@ -202,7 +202,7 @@ Module Module1
                             ErrMessage("adds.dwt のコピーができません")
                         End Try
                     End If
-                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache\Template\adds_A.dwt")
+                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds_A.dwt")
                     StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds_A.dwt")
                     If Not File.Exists(StrCopyFrom) Then
                         Try
@@ -211,7 +211,7 @@ Module Module1
                             ErrMessage("adds_A.dwt のコピーができません")
                         End Try
                     End If
-                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache\Template\adds3D.dwt")
+                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds3D.dwt")
                     StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds3D.dwt")
                     If Not File.Exists(StrCopyFrom) Then
                         Try
@@ -220,7 +220,7 @@ Module Module1
                             ErrMessage("adds3D.dwt のコピーができません")
                         End Try
                     End If
-                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache\Template\adds3D_A.dwt")
+                    StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds3D_A.dwt")
                     StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds3D_A.dwt")
                     If Not File.Exists(StrCopyFrom) Then
                         Try

@@ -23,7 +23,7 @@ Friend Class ComTools
     ''' configuration only when it was fetched. The disposed flag makes a second call do nothing.
     ''' </summary>
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
-        If Not Me.disposed Then
+        If Not Me.disposed AndAlso System.Runtime.InteropServices.Marshal.IsComObject(_acadApp) Then
             System.Runtime.InteropServices.Marshal.ReleaseComObject(_acadUt)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(_acadDoc)
             System.Runtime.InteropServices.Marshal.ReleaseComObject(_acadApp)

@@ -1,0 +1,4 @@
+' Gap to fill: the FrmStampML dialog.
+Public Class FrmStampML
+    Inherits FrmStamp
+End Class
