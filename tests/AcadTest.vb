@@ -27,8 +27,24 @@ Public MustInherit Class AcadTest
         UI.Reset()
     End Sub
 
+    ''' <summary>A failed step on a window fails the test.</summary>
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Console.SetOut(_oldOut)
+        If UI.Failure IsNot Nothing Then Throw New Exception("A step on a window failed", UI.Failure)
+    End Sub
+
+    ''' <summary>Shows a new form as ShowModalDialog does, runs the step on it, and closes it if the step left it open.</summary>
+    Protected Sub Run(Of T As {Form, New})(Optional act As Action(Of T) = Nothing, Optional prepare As Action(Of T) = Nothing)
+        If act IsNot Nothing Then
+            UI.OnForm(Of T)(Sub(f)
+                                act(f)
+                                If f.Visible Then f.Close()
+                            End Sub)
+        End If
+        Using form As New T
+            If prepare IsNot Nothing Then prepare(form)
+            Application.ShowModalDialog(form)
+        End Using
     End Sub
 
     ''' <summary>What the user types from now on, one line each.</summary>
@@ -107,14 +123,22 @@ Friend Module UI
     Friend ReadOnly Messages As New List(Of String)
     ''' <summary>The button pressed in message boxes.</summary>
     Friend Answer As DialogResult = DialogResult.OK
+    Friend Failure As Exception
     Private ReadOnly Steps As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
     Private ReadOnly Handled As New HashSet(Of Form)
+    ''' <summary>When each dialog without a step was first seen: one left open for 5 seconds fails the test and is closed.</summary>
+    Private ReadOnly Waiting As New Dictionary(Of Form, Date)
+    Private ReadOnly Watch As New Timer With {.Interval = 500}
     Private _installed As Boolean
 
     Friend Sub Reset()
         Messages.Clear() : Steps.Clear() : Handled.Clear()
+        Failure = Nothing : Waiting.Clear()
         Answer = DialogResult.OK
-        If Not _installed Then AddHandler System.Windows.Forms.Application.Idle, AddressOf Idle
+        If Not _installed Then
+            AddHandler System.Windows.Forms.Application.Idle, AddressOf Idle
+            Watch.Start()
+        End If
         _installed = True
     End Sub
 
@@ -142,11 +166,23 @@ Friend Module UI
                 Continue For
             End If
             Dim i As Integer = Steps.FindIndex(Function(s) s.Key(f))
-            If i < 0 Then Continue For
+            If i < 0 Then
+                If Not Waiting.ContainsKey(f) Then Waiting(f) = Date.Now
+                If (Date.Now - Waiting(f)).TotalSeconds > 5 AndAlso f.Modal Then
+                    Failure = New Exception("No step for the window " & f.Text)
+                    f.Close()
+                End If
+                Continue For
+            End If
             Handled.Add(f)
             Dim act As Action(Of Form) = Steps(i).Value
             Steps.RemoveAt(i)
-            act(f)
+            Try
+                act(f)
+            Catch ex As Exception
+                Failure = ex
+                f.Close()
+            End Try
         Next
     End Sub
 End Module

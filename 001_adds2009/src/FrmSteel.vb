@@ -92,7 +92,7 @@ Public Class FrmSteel
             ElseIf dfile <> String.Empty Then
                 TextBoxDfile1.Text = FindFile(dfile)
             Else
-                TextBoxDfile1.Text = addsdir & "LISP\Catalog\H形鋼.xml"
+                TextBoxDfile1.Text = addsdir & "LISP/Catalog/H形鋼.xml"
             End If
 
             dfile = AcadReg.GetEnvA("SteelDname2")
@@ -101,16 +101,20 @@ Public Class FrmSteel
             ElseIf dfile <> String.Empty Then
                 TextBoxDfile2.Text = FindFile(dfile)
             Else
-                TextBoxDfile2.Text = addsdir & "LISP\Catalog\鋼管(STK).xml"
+                TextBoxDfile2.Text = addsdir & "LISP/Catalog/鋼管(STK).xml"
             End If
 
             ' Only the H-beam catalog is loaded here, because tab 0 is selected at start. The pipe
             ' catalog is loaded on the first tab change.
-            If TextBoxDfile1.Text <> String.Empty Then DataFileChanged(TextBoxDfile1.Text)
+            If TabControl1.SelectedIndex = 1 Then
+                Call TabControl1_SelectedIndexChanged(Me, EventArgs.Empty)
+            ElseIf TextBoxDfile1.Text <> String.Empty Then
+                DataFileChanged(TextBoxDfile1.Text)
+            End If
 
             Dim sname As String = String.Empty
 
-            If sname <> String.Empty Then
+            If sname = String.Empty Then
                 sname = AcadReg.GetEnvA("SteelName")
             End If
             ' This throws when the catalog gave no names, and the catch above then skips the rest
@@ -282,7 +286,7 @@ Public Class FrmSteel
     End Sub
 
     '登録ボタン
-    Private Sub ButtonSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSave1.Click
+    Private Sub ButtonSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSave1.Click, ButtonSave2.Click
 
         ' Under Option Compare Text, names that differ only in letter case count as duplicates.
         If CheckName() Then
@@ -374,7 +378,7 @@ Public Class FrmSteel
     End Sub
 
     '削除ボタン
-    Private Sub ButtonDel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonDel1.Click
+    Private Sub ButtonDel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonDel1.Click, ButtonDel2.Click
 
         Dim secname As String = ComboBoxName.Text
         Dim res As MsgBoxResult = MsgBox("部材名：" & secname & vbCrLf & "を削除します", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical)

@@ -1,21 +1,48 @@
+Option Compare Text
 Imports System.Xml
 
-' Gap to fill: the shared XML catalog document.
+''' <summary>
+''' データファイル（XML）を読み込む共有のドキュメント（Singleton）。
+''' 読み込みは同じ XmlDoc に行うので、先に XmlDoc を受け取った側も新しい内容を見る。
+''' </summary>
 Public Class XMLadds
+
+    Private Shared _XMLadds As New XMLadds
+    Private ReadOnly _XmlDoc As New XmlDocument
+
+    Private Sub New()
+    End Sub
+
     Public Shared Function GetInstance() As XMLadds
-        Throw New NotImplementedException()
+        Return _XMLadds
     End Function
-    Public ReadOnly Property XmlDoc As XmlDocument
+
+    Public ReadOnly Property XmlDoc() As XmlDocument
         Get
-            Throw New NotImplementedException()
+            Return _XmlDoc
         End Get
     End Property
-    Public ReadOnly Property RootXmlNode As XmlNode
+
+    ''' <summary>
+    ''' ドキュメントのルート要素
+    ''' </summary>
+    Public ReadOnly Property RootXmlNode() As XmlNode
         Get
-            Throw New NotImplementedException()
+            Return _XmlDoc.DocumentElement
         End Get
     End Property
+
+    ''' <summary>
+    ''' XML ファイルを読み込む（失敗したらメッセージを出して False）
+    ''' </summary>
     Public Function LoadXMLfile(ByVal FileName As String) As Boolean
-        Throw New NotImplementedException()
+        Try
+            _XmlDoc.Load(FileName)
+            Return True
+        Catch ex As Exception
+            Message.ErrMessage(ex, "データファイル " & FileName & " を読み込めません")
+            Return False
+        End Try
     End Function
+
 End Class

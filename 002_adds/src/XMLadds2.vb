@@ -1,14 +1,22 @@
+Option Compare Text
 Imports System.Xml
 
-' Gap to fill: a new XML document that is disposed after use.
+''' <summary>
+''' 一時的に使う新しい XML ドキュメント
+''' </summary>
 Public Class XMLadds2
     Implements IDisposable
-    Public ReadOnly Property XmlDoc As XmlDocument
+
+    Private _XmlDoc As New XmlDocument
+
+    Public ReadOnly Property XmlDoc() As XmlDocument
         Get
-            Throw New NotImplementedException()
+            Return _XmlDoc
         End Get
     End Property
+
     Public Sub Dispose() Implements IDisposable.Dispose
-        Throw New NotImplementedException()
+        _XmlDoc = Nothing
     End Sub
+
 End Class

@@ -463,7 +463,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property LayoutId As ObjectId
         Public Property PathName As String = ""
         Public Property Origin As Point3d
+        ''' <summary>A viewport gets the next free number, from 2.</summary>
         Public Function AppendEntity(entity As Entity) As ObjectId
+            Dim viewport As Viewport = TryCast(entity, Viewport)
+            If viewport IsNot Nothing AndAlso viewport.Number = 0 Then
+                viewport.Number = Math.Max(1, Database.LiveObjects().OfType(Of Viewport)().Select(Function(v) v.Number).DefaultIfEmpty(0).Max()) + 1
+            End If
             Dim id As ObjectId = Database.Add(entity, ObjectId)
             _entities.Add(id)
             Database.LastEntity = id

@@ -325,11 +325,25 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return prompts.Last
         End Function
 
+        ''' <summary>Inside a layout viewport, that viewport's view.</summary>
+        Private Function ActiveViewport() As Viewport
+            Dim db As Database = _document.Database
+            If CInt(db.SysVars("TILEMODE")) <> 0 OrElse CInt(db.SysVars("CVPORT")) = 1 Then Return Nothing
+            Return db.LiveObjects().OfType(Of Viewport)().FirstOrDefault(Function(v) v.Number = CInt(db.SysVars("CVPORT")))
+        End Function
+
         Public Function GetCurrentView() As ViewTableRecord
+            Dim vp As Viewport = ActiveViewport()
+            If vp IsNot Nothing Then Return New ViewTableRecord With {.CenterPoint = vp.ViewCenter, .Height = vp.ViewHeight, .Width = vp.ViewHeight * vp.Width / vp.Height}
             If _view Is Nothing Then _view = New ViewTableRecord With {.Height = 297, .Width = 420, .CenterPoint = New Point2d(210, 148.5)}
             Return New ViewTableRecord With {.CenterPoint = _view.CenterPoint, .Height = _view.Height, .Width = _view.Width, .ViewDirection = _view.ViewDirection, .Target = _view.Target, .ViewTwist = _view.ViewTwist}
         End Function
         Public Sub SetCurrentView(value As ViewTableRecord)
+            Dim vp As Viewport = ActiveViewport()
+            If vp IsNot Nothing Then
+                vp.ViewCenter = value.CenterPoint : vp.ViewHeight = value.Height
+                Return
+            End If
             _view = New ViewTableRecord With {.CenterPoint = value.CenterPoint, .Height = value.Height, .Width = value.Width, .ViewDirection = value.ViewDirection, .Target = value.Target, .ViewTwist = value.ViewTwist}
         End Sub
     End Class

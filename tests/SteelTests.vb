@@ -1,0 +1,144 @@
+Imports System.IO
+Imports System.Xml
+Imports Autodesk.AutoCAD.DatabaseServices
+Imports Autodesk.AutoCAD.Geometry
+Imports adds2009
+
+''' <summary>ADDS_STLHA, ADDS_STLHB and ADDS_STLP: steel sections, their names as text or leaders, and the catalogs.</summary>
+Public Class SteelTests
+    Inherits AcadTest
+
+    Private ReadOnly _location As String
+
+    Public Sub New()
+        ClearProfile()
+        _location = Install()
+    End Sub
+
+    Private Function Drawn(Of T As Entity)() As List(Of T)
+        Dim space As BlockTableRecord = Doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead)
+        Return space.Cast(Of ObjectId)().Select(Function(id) Entity(Of DBObject)(id)).OfType(Of T)().ToList()
+    End Function
+
+    Private Shared Function Near(a As Point2d, x As Double, y As Double) As Boolean
+        Return a.GetDistanceTo(New Point2d(x, y)) < 0.000001
+    End Function
+
+    <Fact>
+    Public Sub HBeamWithFilletsIsAGroupedOutlineAndPoint()
+        Input("100,100" & vbLf & vbLf)
+        Run(Of FrmSteel)(Sub(f)
+                             f.ComboBoxName.SelectedItem = "H-200×200×8×12"
+                             f.RadioButtonMC.Checked = True
+                             f.ButtonOK.PerformClick()
+                         End Sub, Sub(f) f.TabControl1.SelectTab(0))
+        Dim outline As Polyline = Drawn(Of Polyline)().Single()
+        Assert.True(outline.Closed)
+        Assert.Equal(20, outline.NumberOfVertices)
+        Assert.True(Near(outline.GetPoint2dAt(0), 100, 0) AndAlso Near(outline.GetPoint2dAt(1), 0, 0))
+        Dim bulged As Integer() = Enumerable.Range(0, 20).Where(Function(i) outline.GetBulgeAt(i) <> 0).ToArray()
+        Assert.Equal({3, 6, 13, 16}, bulged)
+        Assert.Equal(Math.Tan(Math.PI / 8), outline.GetBulgeAt(3), 12)
+        Dim mark As DBPoint = Drawn(Of DBPoint)().Single()
+        Assert.Equal(("Defpoints", New Point3d(100, 100, 0)), (mark.Layer, mark.Position))
+        Dim grp As Group = CType(Doc.Database.GroupDictionaryId.GetObject(OpenMode.ForRead), DBDictionary).Cast(Of DBDictionaryEntry)().Select(Function(e) Entity(Of Group)(e.Value)).Single()
+        Assert.Equal({outline.ObjectId, mark.ObjectId}, grp.GetAllEntityIds())
+    End Sub
+
+    <Fact>
+    Public Sub TurnedHBeamWithoutFilletHasSixteenVertices()
+        Input("0,0" & vbLf & vbLf)
+        Run(Of FrmSteel)(Sub(f)
+                             f.TextBoxP5.Text = "0"
+                             f.ButtonOK.PerformClick()
+                         End Sub, Sub(f)
+                                      f.TabControl1.SelectTab(0)
+                                      f.TextBoxRotate.Text = "90"
+                                  End Sub)
+        Dim outline As Polyline = Drawn(Of Polyline)().Single()
+        Assert.Equal(16, outline.NumberOfVertices)
+        Assert.True(Near(outline.GetPoint2dAt(0), 0, 50), outline.GetPoint2dAt(0).ToString())
+        Dim p As Point3d = Drawn(Of DBPoint)().Single().Position
+        Assert.True(Near(New Point2d(p.X, p.Y), -50, 50))
+    End Sub
+
+    <Fact>
+    Public Sub PipeIsTwoCircles()
+        Input("0,0" & vbLf & vbLf)
+        Dim names As String() = Nothing
+        Run(Of FrmSteel)(Sub(f)
+                             names = f.ComboBoxName.Items.Cast(Of String)().ToArray()
+                             f.ComboBoxName.SelectedItem = "φ114.3×4.5"
+                             f.ButtonOK.PerformClick()
+                         End Sub, Sub(f) f.TabControl1.SelectTab(1))
+        Assert.Contains("φ48.6×2.3", names)
+        Dim circles As List(Of Circle) = Drawn(Of Circle)()
+        Assert.Equal({57.15, 52.65}, circles.Select(Function(c) Math.Round(c.Radius, 6)))
+        Assert.All(circles, Sub(c) Assert.Equal(New Point3d(57.15, 57.15, 0), c.Center))
+    End Sub
+
+    <Fact>
+    Public Sub NameAsTextAndAsLeader()
+        Input("10,10" & vbLf & "20,20" & vbLf & vbLf & "0,0" & vbLf & "10,10" & vbLf & vbLf & vbLf)
+        Run(Of FrmSteel)(Sub(f)
+                             f.TypeText.Checked = True
+                             f.ButtonOK.PerformClick()
+                             f.TypeLeader.Checked = True
+                             f.ButtonOK.PerformClick()
+                         End Sub)
+        Dim text As DBText = Drawn(Of DBText)().Single()
+        Assert.Equal(("H-100×100×6×8", New Point3d(10, 10, 0), Math.PI / 4, 2.5), (text.TextString, text.Position, text.Rotation, text.Height))
+        Dim leader As MLeader = Drawn(Of MLeader)().Single()
+        Assert.Equal("H-100×100×6×8", leader.MText.Contents)
+        Assert.Equal({New Point3d(0, 0, 0), New Point3d(10, 10, 0)}, {leader.GetVertex(0, 0), leader.GetVertex(0, 1)})
+    End Sub
+
+    Private Function CatalogNames() As String()
+        Dim xml As New XmlDocument
+        xml.Load(Path.Combine(_location, "LISP", "Catalog", "H形鋼.xml"))
+        Return xml.SelectNodes("Sections/Section/Name").Cast(Of XmlNode)().Select(Function(n) n.InnerText).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub RegisterAddsASectionAndDeleteRemovesIt()
+        Dim added As String() = Nothing
+        Run(Of FrmSteel)(Sub(f)
+                             f.ComboBoxName.Text = "H-250×125×6×9"
+                             f.TextBoxP1.Text = "250" : f.TextBoxP2.Text = "125" : f.TextBoxP3.Text = "6" : f.TextBoxP4.Text = "9" : f.TextBoxP5.Text = "8"
+                             f.ButtonSave1.PerformClick()
+                             added = CatalogNames()
+                             f.ComboBoxName.SelectedItem = "H-250×125×6×9"
+                             UI.Answer = Windows.Forms.DialogResult.Yes
+                             f.ButtonDel1.PerformClick()
+                         End Sub)
+        Assert.Equal("H-250×125×6×9", added.Last())
+        Assert.DoesNotContain("H-250×125×6×9", CatalogNames())
+        Assert.Equal(added.Length - 1, CatalogNames().Length)
+    End Sub
+
+    <Fact>
+    Public Sub ZeroOrTextParametersDrawNothing()
+        Input("0,0" & vbLf & vbLf)
+        Run(Of FrmSteel)(Sub(f)
+                             f.TextBoxP1.Text = "0"
+                             f.ButtonOK.PerformClick()
+                             f.TextBoxP1.Text = "せい"
+                             Assert.Throws(Of InvalidCastException)(Sub() f.ButtonOK.PerformClick())
+                         End Sub)
+        Assert.Equal("パラメータは 0 より大きい数字を入れてください", UI.Messages.Single())
+        Assert.Empty(Drawn(Of Entity)())
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreRestoredNextTime()
+        Run(Of FrmSteel)(Sub(f)
+                             f.ComboBoxName.SelectedIndex = 2
+                             f.RadioButtonTR.Checked = True
+                             f.TypeText.Checked = True
+                             f.ButtonOK.PerformClick()
+                         End Sub)
+        Dim restored As Object() = Nothing
+        Run(Of FrmSteel)(Sub(f) restored = {f.ComboBoxName.Text, f.RadioButtonTR.Checked, f.TypeText.Checked})
+        Assert.Equal(New Object() {"H-200×200×8×12", True, True}, restored)
+    End Sub
+End Class
