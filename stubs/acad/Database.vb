@@ -99,8 +99,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Shared _lastId As Integer
         Private ReadOnly _objects As New Dictionary(Of Integer, DBObject)
         Friend ReadOnly SysVars As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
-        ''' <summary>Annotation scales: name, paper units, drawing units.</summary>
-        Friend ReadOnly Scales As New List(Of Tuple(Of String, Double, Double))
+        Public ReadOnly Property ObjectContextManager As New ObjectContextManager
         Public ReadOnly Property TransactionManager As TransactionManager
         Public ReadOnly Property BlockTableId As ObjectId
         Public ReadOnly Property LayerTableId As ObjectId
@@ -149,7 +148,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 tabOrder += 1
             Next
             For Each s As Double In {1, 2, 5, 10, 20, 50, 100}
-                Scales.Add(Tuple.Create("1:" & s, 1.0, s))
+                ObjectContextManager.Scales.Add(New AnnotationScale With {.Name = "1:" & s, .PaperUnits = 1, .DrawingUnits = s})
             Next
             For Each pair As Object() In {
                     New Object() {"TILEMODE", 1S}, New Object() {"CVPORT", 2S}, New Object() {"CLAYER", "0"},
@@ -221,14 +220,23 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             End Get
         End Property
 
+        ''' <summary>The current annotation scale, CANNOSCALE.</summary>
+        Public Property Cannoscale As AnnotationScale
+            Get
+                Return ObjectContextManager.Scales.First(Function(t) t.Name = CStr(SysVars("CANNOSCALE")))
+            End Get
+            Set(value As AnnotationScale)
+                SetSysVar("CANNOSCALE", value.Name)
+            End Set
+        End Property
+
         ''' <summary>System variables; DIMANNO follows the current dimension style and CANNOSCALEVALUE the current scale.</summary>
         Friend Function GetSysVar(name As String) As Object
             Select Case name.ToUpperInvariant()
                 Case "DIMANNO"
                     Return If(CType(Dimstyle.Target, DBObject).Annotative = AnnotativeStates.True, 1S, 0S)
                 Case "CANNOSCALEVALUE"
-                    Dim s = Scales.First(Function(t) t.Item1 = CStr(SysVars("CANNOSCALE")))
-                    Return s.Item2 / s.Item3
+                    Return Cannoscale.Scale
             End Select
             If Not SysVars.ContainsKey(name) Then Throw New Exception(ErrorStatus.InvalidInput)
             Return SysVars(name)
@@ -242,7 +250,7 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Case "CLAYER"
                     If Not Table(LayerTableId).Has(CStr(converted)) Then Throw New Exception(ErrorStatus.InvalidInput)
                 Case "CANNOSCALE"
-                    If Not Scales.Any(Function(t) t.Item1 = CStr(converted)) Then Throw New Exception(ErrorStatus.InvalidInput)
+                    If Not ObjectContextManager.Scales.Any(Function(t) t.Name = CStr(converted)) Then Throw New Exception(ErrorStatus.InvalidInput)
                 Case "TILEMODE"
                     SysVars("CVPORT") = If(CInt(converted) = 0, 1S, 2S)
             End Select
@@ -655,6 +663,35 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Function GetViewports() As ObjectIdCollection
             Dim block As BlockTableRecord = BlockTableRecordId.Target
             Return New ObjectIdCollection(block.Cast(Of ObjectId)().Where(Function(id) TypeOf id.Target Is Viewport).ToArray())
+        End Function
+    End Class
+
+    Public Class ObjectContext
+        Public Property Name As String = ""
+    End Class
+
+    Public Class AnnotationScale
+        Inherits ObjectContext
+        Public Property PaperUnits As Double = 1
+        Public Property DrawingUnits As Double = 1
+        ''' <summary>Paper units per drawing unit: 0.01 for 1:100.</summary>
+        Public ReadOnly Property Scale As Double
+            Get
+                Return PaperUnits / DrawingUnits
+            End Get
+        End Property
+    End Class
+
+    Public Class ObjectContextCollection
+        Inherits List(Of ObjectContext)
+    End Class
+
+    ''' <summary>The drawing's contexts: only its annotation scales.</summary>
+    Public Class ObjectContextManager
+        Friend ReadOnly Scales As New ObjectContextCollection
+        Public Function GetContextCollection(collectionName As String) As ObjectContextCollection
+            If collectionName <> "ACDB_ANNOTATIONSCALES" Then Throw New Exception(ErrorStatus.KeyNotFound)
+            Return Scales
         End Function
     End Class
 
