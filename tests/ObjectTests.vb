@@ -99,13 +99,16 @@ Public Class ObjectTests
         Dim leader As New MLeader
         leader.MText = New MText With {.Contents = "A-1 詳細"}
         Dim leaderId As ObjectId = Add(leader)
+        Dim attribute As New AttributeReference With {.TextString = "A-1"}
+        Entity(Of BlockReference)(Insert("札")).AttributeCollection.AppendAttribute(attribute)
         Input("A-1" & vbLf & "B-2" & vbLf)
         Assert.Equal(2, FandR.ReplaceText())
         Assert.Equal(("部材 B-2", "B-2\PB-2", "A-2"), (Entity(Of DBText)(text).TextString, Entity(Of MText)(mtext).Contents, Entity(Of DBText)(other).TextString))
         Assert.Equal(("A-1", "A-1 詳細"), (Entity(Of Dimension)(dimension).DimensionText, Entity(Of MLeader)(leaderId).MText.Contents))
         Input("A-1" & vbLf & "C-3" & vbLf)
-        Assert.Equal(2, FandR.ReplaceText(FandR.EntityTypes.相当する文字))
-        Assert.Equal(("C-3", "C-3 詳細"), (Entity(Of Dimension)(dimension).DimensionText, Entity(Of MLeader)(leaderId).MText.Contents))
+        Assert.Equal("A-1", attribute.TextString)
+        Assert.Equal(3, FandR.ReplaceText(FandR.EntityTypes.相当する文字))
+        Assert.Equal(("C-3", "C-3 詳細", "C-3"), (Entity(Of Dimension)(dimension).DimensionText, Entity(Of MLeader)(leaderId).MText.Contents, attribute.TextString))
         Input("A-2" & vbLf)
         Assert.Equal(-1, FandR.ReplaceText())
         Assert.Equal("A-2", Entity(Of DBText)(other).TextString)

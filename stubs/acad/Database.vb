@@ -9,7 +9,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Enum OpenMode
         ForRead = 0
         ForWrite = 1
-        ForNotify = 2
     End Enum
 
     Public Enum AnnotativeStates
@@ -37,11 +36,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public ReadOnly Property Database As Database
             Get
                 Return Db
-            End Get
-        End Property
-        Public ReadOnly Property IsErased As Boolean
-            Get
-                Return Db IsNot Nothing AndAlso Db.Lookup(Value).Erased
             End Get
         End Property
         Public Function GetObject(mode As OpenMode) As DBObject
@@ -140,12 +134,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             CType(TextStyleTableId.Target, SymbolTable).Add(New TextStyleTableRecord With {.Name = "Standard"})
             CType(DimStyleTableId.Target, SymbolTable).Add(New DimStyleTableRecord With {.Name = "Standard"})
             Dim layouts As DBDictionary = LayoutDictionaryId.Target
-            Dim tabOrder As Integer = 0
             For Each space As String() In {New String() {BlockTableRecord.ModelSpace, "Model"}, New String() {BlockTableRecord.PaperSpace, "Layout1"}}
                 Dim btrId As ObjectId = CType(BlockTableId.Target, SymbolTable).Add(New BlockTableRecord With {.Name = space(0)})
-                Dim layout As New Layout With {.LayoutName = space(1), .BlockTableRecordId = btrId, .TabOrder = tabOrder}
+                Dim layout As New Layout With {.LayoutName = space(1), .BlockTableRecordId = btrId}
                 CType(btrId.Target, BlockTableRecord).LayoutId = layouts.SetAt(space(1), layout)
-                tabOrder += 1
             Next
             For Each s As Double In {1, 2, 5, 10, 20, 50, 100}
                 ObjectContextManager.Scales.Add(New AnnotationScale With {.Name = "1:" & s, .PaperUnits = 1, .DrawingUnits = s})
@@ -191,15 +183,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Dim paper As Boolean = CInt(SysVars("TILEMODE")) = 0 AndAlso CInt(SysVars("CVPORT")) = 1
                 Return Table(BlockTableId)(If(paper, BlockTableRecord.PaperSpace, BlockTableRecord.ModelSpace))
             End Get
-        End Property
-
-        Public Property Clayer As ObjectId
-            Get
-                Return Table(LayerTableId)(CStr(SysVars("CLAYER")))
-            End Get
-            Set(value As ObjectId)
-                SysVars("CLAYER") = CType(value.Target, SymbolTableRecord).Name
-            End Set
         End Property
 
         Public ReadOnly Property Textstyle As ObjectId
@@ -361,11 +344,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return New Handle(_id.Value)
             End Get
         End Property
-        Public ReadOnly Property IsErased As Boolean
-            Get
-                Return Erased
-            End Get
-        End Property
         ''' <summary>Only text, dimensions, leaders, blocks and their styles can be annotative.</summary>
         Protected Overridable ReadOnly Property CanBeAnnotative As Boolean
             Get
@@ -388,8 +366,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Erased = flag
         End Sub
         Public Sub UpgradeOpen()
-        End Sub
-        Public Sub DowngradeOpen()
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
@@ -510,9 +486,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     Public Class LayerTableRecord
         Inherits SymbolTableRecord
         Public Property Color As Color = Color.FromColorIndex(ColorMethod.ByAci, 7)
-        Public Property IsFrozen As Boolean
-        Public Property IsOff As Boolean
-        Public Property IsLocked As Boolean
     End Class
 
     Public Class TextStyleTableRecord
@@ -543,10 +516,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property CenterPoint As Point2d
         Public Property Height As Double = 1
         Public Property Width As Double = 1
-        Public Property ViewDirection As Vector3d = Vector3d.ZAxis
-        Public Property Target As Point3d
-        Public Property ViewTwist As Double
-        Public Property IsPaperspaceView As Boolean
     End Class
 
     Public Structure DBDictionaryEntry
@@ -659,11 +628,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits DBObject
         Public Property LayoutName As String = ""
         Public Property BlockTableRecordId As ObjectId
-        Public Property TabOrder As Integer
-        Public Function GetViewports() As ObjectIdCollection
-            Dim block As BlockTableRecord = BlockTableRecordId.Target
-            Return New ObjectIdCollection(block.Cast(Of ObjectId)().Where(Function(id) TypeOf id.Target Is Viewport).ToArray())
-        End Function
     End Class
 
     Public Class ObjectContext
@@ -729,25 +693,15 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Enum PlotType
-        Display = 0
-        Extents = 1
-        Limits = 2
-        View = 3
-        Window = 4
         Layout = 5
     End Enum
 
     Public Enum PlotRotation
         Degrees000 = 0
-        Degrees090 = 1
-        Degrees180 = 2
-        Degrees270 = 3
     End Enum
 
     Public Enum PlotPaperUnit
-        Inches = 0
         Millimeters = 1
-        Pixels = 2
     End Enum
 
 End Namespace

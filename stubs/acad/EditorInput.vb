@@ -10,8 +10,6 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Enum PromptStatus
         None = 5000
-        Modeless = 5027
-        Other = 5028
         OK = 5100
         Keyword = -5005
         [Error] = -5001
@@ -82,16 +80,6 @@ Namespace Autodesk.AutoCAD.EditorInput
 
     Public Class PromptStringOptions
         Inherits PromptOptions
-        Public Property AllowSpaces As Boolean = True
-        Public Property DefaultValue As String = ""
-        Public Property UseDefaultValue As Boolean
-        Public Sub New(message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
-    Public Class PromptKeywordOptions
-        Inherits PromptOptions
         Public Sub New(message As String)
             MyBase.New(message)
         End Sub
@@ -130,7 +118,6 @@ Namespace Autodesk.AutoCAD.EditorInput
     Public Class PromptEntityResult
         Inherits PromptResult
         Public Property ObjectId As ObjectId
-        Public Property PickedPoint As Point3d
     End Class
 
     Public Class SelectedObject
@@ -223,20 +210,7 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Function GetString(options As PromptStringOptions) As PromptResult
             Dim line As String = Host.Prompt(options.Message)
             If line Is Nothing Then Return New PromptResult With {.Status = PromptStatus.Cancel}
-            If line = "" AndAlso options.UseDefaultValue Then line = options.DefaultValue
             Return New PromptResult With {.Status = PromptStatus.OK, .StringResult = line}
-        End Function
-
-        ''' <summary>A keyword, or Enter for None where allowed.</summary>
-        Public Function GetKeywords(options As PromptKeywordOptions) As PromptResult
-            Do
-                Dim line As String = Host.Prompt(options.Message)
-                If line Is Nothing Then Return New PromptResult With {.Status = PromptStatus.Cancel}
-                If line.Trim() = "" AndAlso options.AllowNone Then Return New PromptResult With {.Status = PromptStatus.None}
-                Dim keyword As String = options.Keywords.Match(line.Trim())
-                If keyword IsNot Nothing Then Return New PromptResult With {.Status = PromptStatus.OK, .StringResult = keyword}
-                WriteMessage(vbLf & "無効なオプション キーワードです。")
-            Loop
         End Function
 
         ''' <summary>One object by handle or "last".</summary>
@@ -302,17 +276,12 @@ Namespace Autodesk.AutoCAD.EditorInput
             Return result.Where(Function(id) Passes(CType(id.Target, Entity), filter)).ToList()
         End Function
 
-        ''' <summary>Code 0 is a comma list of DXF names, code 8 a layer name; both ignore case.</summary>
+        ''' <summary>Code 0 is a comma list of DXF names, ignoring case.</summary>
         Private Shared Function Passes(entity As Entity, filter As SelectionFilter) As Boolean
             If filter Is Nothing Then Return True
             For Each tv As TypedValue In filter.Values
                 Dim names As String() = CStr(tv.Value).Split(","c).Select(Function(s) s.Trim()).ToArray()
-                Select Case tv.TypeCode
-                    Case DxfCode.Start
-                        If Not names.Any(Function(n) String.Equals(n, entity.DxfName, StringComparison.OrdinalIgnoreCase)) Then Return False
-                    Case DxfCode.LayerName
-                        If Not names.Any(Function(n) String.Equals(n, entity.Layer, StringComparison.OrdinalIgnoreCase)) Then Return False
-                End Select
+                If tv.TypeCode = DxfCode.Start AndAlso Not names.Any(Function(n) String.Equals(n, entity.DxfName, StringComparison.OrdinalIgnoreCase)) Then Return False
             Next
             Return True
         End Function
@@ -336,7 +305,7 @@ Namespace Autodesk.AutoCAD.EditorInput
             Dim vp As Viewport = ActiveViewport()
             If vp IsNot Nothing Then Return New ViewTableRecord With {.CenterPoint = vp.ViewCenter, .Height = vp.ViewHeight, .Width = vp.ViewHeight * vp.Width / vp.Height}
             If _view Is Nothing Then _view = New ViewTableRecord With {.Height = 297, .Width = 420, .CenterPoint = New Point2d(210, 148.5)}
-            Return New ViewTableRecord With {.CenterPoint = _view.CenterPoint, .Height = _view.Height, .Width = _view.Width, .ViewDirection = _view.ViewDirection, .Target = _view.Target, .ViewTwist = _view.ViewTwist}
+            Return New ViewTableRecord With {.CenterPoint = _view.CenterPoint, .Height = _view.Height, .Width = _view.Width}
         End Function
         Public Sub SetCurrentView(value As ViewTableRecord)
             Dim vp As Viewport = ActiveViewport()
@@ -344,7 +313,7 @@ Namespace Autodesk.AutoCAD.EditorInput
                 vp.ViewCenter = value.CenterPoint : vp.ViewHeight = value.Height
                 Return
             End If
-            _view = New ViewTableRecord With {.CenterPoint = value.CenterPoint, .Height = value.Height, .Width = value.Width, .ViewDirection = value.ViewDirection, .Target = value.Target, .ViewTwist = value.ViewTwist}
+            _view = New ViewTableRecord With {.CenterPoint = value.CenterPoint, .Height = value.Height, .Width = value.Width}
         End Sub
     End Class
 

@@ -9,9 +9,7 @@ Namespace Autodesk.AutoCAD.Colors
     Public Enum ColorMethod
         ByLayer = &HC0
         ByBlock = &HC1
-        ByColor = &HC2
         ByAci = &HC3
-        None = &HC8
     End Enum
 
     Public NotInheritable Class Color
@@ -50,59 +48,40 @@ End Namespace
 Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Enum LineWeight
-        ByLineWeightDefault = -3
-        ByBlock = -2
         ByLayer = -1
         LineWeight000 = 0
-        LineWeight025 = 25
-        LineWeight050 = 50
     End Enum
 
     Public Enum TextHorizontalMode
         TextLeft = 0
         TextCenter = 1
-        TextRight = 2
-        TextAlign = 3
-        TextMid = 4
-        TextFit = 5
     End Enum
 
     Public Enum TextVerticalMode
         TextBase = 0
         TextBottom = 1
         TextVerticalMid = 2
-        TextTop = 3
     End Enum
 
     Public Enum AttachmentPoint
         TopLeft = 1
-        TopCenter = 2
         MiddleCenter = 5
-        BottomLeft = 7
     End Enum
 
     Public Enum ContentType
-        NoneContent = 0
-        BlockContent = 1
         MTextContent = 2
     End Enum
 
     Public Enum TextAttachmentType
-        AttachmentTopOfTop = 0
         AttachmentMiddle = 3
-        AttachmentBottomLine = 6
     End Enum
 
     Public Enum TextAlignmentType
         LeftAlignment = 0
-        CenterAlignment = 1
-        RightAlignment = 2
     End Enum
 
     Public Enum DxfCode
         Start = 0
-        Text = 1
-        LayerName = 8
     End Enum
 
     Public Structure TypedValue
@@ -192,11 +171,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Entity
         Public Overridable Property StartPoint As Point3d
         Public Overridable Property EndPoint As Point3d
-        Public Overridable ReadOnly Property StartParam As Double
-            Get
-                Return 0
-            End Get
-        End Property
         Public MustOverride ReadOnly Property EndParam As Double
         Public MustOverride Function GetPointAtParameter(value As Double) As Point3d
     End Class
@@ -328,7 +302,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Property TextString As String = ""
         Public Property Height As Double
         Public Property Rotation As Double
-        Public Property WidthFactor As Double = 1
         Public Property TextStyleId As ObjectId
         Public Property HorizontalMode As TextHorizontalMode
         Public Property VerticalMode As TextVerticalMode
@@ -356,7 +329,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
 
     Public Class AttributeReference
         Inherits DBText
-        Public Property Tag As String = ""
         Friend Overrides ReadOnly Property DxfName As String
             Get
                 Return "ATTRIB"
@@ -458,9 +430,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Public Function GetVertex(leaderLineIndex As Integer, index As Integer) As Point3d
             Return _lines(leaderLineIndex)(index)
         End Function
-        Public Function VerticesCount(leaderLineIndex As Integer) As Integer
-            Return _lines(leaderLineIndex).Count
-        End Function
         ''' <summary>The dogleg points along X, to the side the last segment heads.</summary>
         Public Function GetDogleg(leaderIndex As Integer) As Vector3d
             If _lines.Count = 0 OrElse _lines(0).Count < 2 Then Return Vector3d.XAxis
@@ -528,7 +497,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Inherits Entity
         Public Property DimensionText As String = ""
         Public Property DimensionStyle As ObjectId
-        Public Property TextPosition As Point3d
         Friend Overrides ReadOnly Property DxfName As String
             Get
                 Return "DIMENSION"
@@ -539,7 +507,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return True
             End Get
         End Property
-        Public MustOverride ReadOnly Property Measurement As Double
     End Class
 
     Public Class AlignedDimension
@@ -553,11 +520,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Me.XLine1Point = xLine1Point : Me.XLine2Point = xLine2Point : Me.DimLinePoint = dimLinePoint
             DimensionText = dimText : DimensionStyle = dimStyle
         End Sub
-        Public Overrides ReadOnly Property Measurement As Double
-            Get
-                Return XLine1Point.DistanceTo(XLine2Point)
-            End Get
-        End Property
         Public Overrides Sub TransformBy(transform As Matrix3d)
             XLine1Point = XLine1Point.TransformBy(transform) : XLine2Point = XLine2Point.TransformBy(transform)
             DimLinePoint = DimLinePoint.TransformBy(transform)
@@ -573,13 +535,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             MyBase.New(xLine1Point, xLine2Point, dimLinePoint, dimText, dimStyle)
             Me.Rotation = rotation
         End Sub
-        ''' <summary>The distance along the dimension's direction.</summary>
-        Public Overrides ReadOnly Property Measurement As Double
-            Get
-                Dim d As Vector3d = XLine2Point - XLine1Point
-                Return Math.Abs(d.X * Math.Cos(Rotation) + d.Y * Math.Sin(Rotation))
-            End Get
-        End Property
     End Class
 
     ''' <summary>A layout viewport, with the layers frozen in it alone.</summary>

@@ -118,21 +118,10 @@ Namespace Autodesk.AutoCAD.Geometry
 
     ''' <summary>Affine transform: a 3x3 part and a translation.</summary>
     Public Structure Matrix3d
-        Private _m(,) As Double
+        Private ReadOnly M(,) As Double
         Private Sub New(m(,) As Double)
-            _m = m
+            Me.M = m
         End Sub
-        Private ReadOnly Property M As Double(,)
-            Get
-                If _m Is Nothing Then _m = New Double(,) {{1, 0, 0, 0}, {0, 1, 0, 0}, {0, 0, 1, 0}}
-                Return _m
-            End Get
-        End Property
-        Public Shared ReadOnly Property Identity As Matrix3d
-            Get
-                Return New Matrix3d(Nothing)
-            End Get
-        End Property
         Public Shared Function Displacement(v As Vector3d) As Matrix3d
             Return New Matrix3d(New Double(,) {{1, 0, 0, v.X}, {0, 1, 0, v.Y}, {0, 0, 1, v.Z}})
         End Function
@@ -143,9 +132,6 @@ Namespace Autodesk.AutoCAD.Geometry
             Return New Matrix3d(New Double(,) {{c, -s, 0, center.X - c * center.X + s * center.Y},
                                                {s, c, 0, center.Y - s * center.X - c * center.Y},
                                                {0, 0, 1, 0}})
-        End Function
-        Public Shared Function Scaling(factor As Double, center As Point3d) As Matrix3d
-            Return New Matrix3d(New Double(,) {{factor, 0, 0, center.X * (1 - factor)}, {0, factor, 0, center.Y * (1 - factor)}, {0, 0, factor, center.Z * (1 - factor)}})
         End Function
         Friend Function Apply(p As Point3d, withTranslation As Boolean) As Point3d
             Dim t As Double = If(withTranslation, 1, 0)

@@ -334,16 +334,6 @@ Namespace Autodesk.AutoCAD.Interop.Common
             End Select
             Return New AcadObject(obj.ObjectId)
         End Function
-        Public ReadOnly Property ObjectID As Integer
-            Get
-                Return Id.Value
-            End Get
-        End Property
-        Public ReadOnly Property Handle As String
-            Get
-                Return Id.Target.Handle.ToString()
-            End Get
-        End Property
         ''' <summary>The first type must be 1001 with the application name as its value.</summary>
         Public Sub SetXData(xDataType As Object, xDataValue As Object)
             Dim types As Short() = CType(xDataType, IEnumerable).Cast(Of Object)().Select(Function(t) CShort(t)).ToArray()

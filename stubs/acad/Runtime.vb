@@ -9,10 +9,6 @@ Namespace Autodesk.AutoCAD.Runtime
     <Flags>
     Public Enum CommandFlags
         Modal = 0
-        Transparent = 1
-        UsePickSet = 2
-        Redraw = 4
-        Session = &H200000
     End Enum
 
     <AttributeUsage(AttributeTargets.Method, AllowMultiple:=True)>
@@ -30,14 +26,12 @@ Namespace Autodesk.AutoCAD.Runtime
     End Class
 
     Public Enum ErrorStatus
-        OK = 0
         InvalidInput = 5
         KeyNotFound = 52
         DuplicateKey = 53
         FileNotFound = 84
         WasErased = 86
         NullObjectId = 101
-        InvalidIndex = 118
         NotApplicable = 3
     End Enum
 

@@ -8,9 +8,7 @@ Namespace Autodesk.AutoCAD.Windows
     Public Enum PaneStyles
         Normal = 1
         NoBorders = 2
-        PopOut = 4
         Command = 8
-        Stretch = 16
     End Enum
 
     Public Class StatusBarMouseDownEventArgs
@@ -56,9 +54,7 @@ Namespace Autodesk.AutoCAD.Windows
     End Enum
 
     Public Enum DockSides
-        None = 0
         Left = &H1000
-        Right = &H2000
     End Enum
 
     ''' <summary>A tool window holding the added controls, one tab each.</summary>
@@ -114,19 +110,11 @@ Namespace Autodesk.Windows
     <Flags>
     Public Enum TaskDialogCommonButtons
         None = 0
-        Ok = 1
-        Yes = 2
-        No = 4
         Cancel = 8
-        Retry = 16
-        Close = 32
     End Enum
 
     Public Enum TaskDialogIcon
         None = 0
-        Warning = 1
-        [Error] = 2
-        Information = 3
     End Enum
 
     Public Class TaskDialogButton
@@ -149,8 +137,7 @@ Namespace Autodesk.Windows
         Public Property Width As Integer
 
         Private Shared ReadOnly CommonIds As New Dictionary(Of TaskDialogCommonButtons, Integer) From {
-            {TaskDialogCommonButtons.Ok, 1}, {TaskDialogCommonButtons.Cancel, 2}, {TaskDialogCommonButtons.Retry, 4},
-            {TaskDialogCommonButtons.Yes, 6}, {TaskDialogCommonButtons.No, 7}, {TaskDialogCommonButtons.Close, 8}}
+            {TaskDialogCommonButtons.Cancel, 2}}
 
         Public Function Show(hwnd As IntPtr, ByRef verificationChecked As Boolean, ByRef radioButtonId As Integer) As Integer
             Dim out As IO.TextWriter = Console.Out
