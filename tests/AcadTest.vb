@@ -77,7 +77,7 @@ Public MustInherit Class AcadTest
     ''' <summary>A copy of the add-in's install folder, registered as its Location, as the installer does.</summary>
     Protected Function Install() As String
         Dim source As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(AcadTest).Assembly.Location), "..", "..", "..", "..", "001_adds2009", "install"))
-        Dim target As String = Path.Combine(Path.GetTempPath(), "adds-install-" & Guid.NewGuid().ToString("N"))
+        Dim target As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "install-" & Guid.NewGuid().ToString("N"))
         For Each file As String In Directory.GetFiles(source, "*", SearchOption.AllDirectories)
             Dim copy As String = Path.Combine(target, file.Substring(source.Length + 1))
             Directory.CreateDirectory(Path.GetDirectoryName(copy))
@@ -108,6 +108,17 @@ Public MustInherit Class AcadTest
 
     Protected Function AddLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As ObjectId
         Return Add(New Line(New Point3d(x1, y1, 0), New Point3d(x2, y2, 0)))
+    End Function
+
+    ''' <summary>The entities of the type in the current space.</summary>
+    Protected Function Drawn(Of T As Entity)() As List(Of T)
+        Dim space As BlockTableRecord = Doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead)
+        Return space.Cast(Of ObjectId)().Select(Function(id) Entity(Of DBObject)(id)).OfType(Of T)().ToList()
+    End Function
+
+    Protected Function Groups() As List(Of Group)
+        Dim dict As DBDictionary = Doc.Database.GroupDictionaryId.GetObject(OpenMode.ForRead)
+        Return dict.Cast(Of DBDictionaryEntry)().Select(Function(e) Entity(Of Group)(e.Value)).ToList()
     End Function
 
     Protected Shared Function Entity(Of T As DBObject)(id As ObjectId) As T

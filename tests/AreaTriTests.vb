@@ -15,11 +15,6 @@ Public Class AreaTriTests
         Input(_base.GetObject(OpenMode.ForRead).Handle.ToString() & vbLf & "2,3" & vbLf)
     End Sub
 
-    Private Function Drawn(Of T As Entity)() As List(Of T)
-        Dim space As BlockTableRecord = Doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead)
-        Return space.Cast(Of ObjectId)().Where(Function(id) id <> _base).Select(Function(id) Entity(Of DBObject)(id)).OfType(Of T)().ToList()
-    End Function
-
     <Fact>
     Public Sub DrawsTheTwoSidesAndTheLengthTexts()
         adds.SysVar.SysVarInteger("LUPREC") = 2
@@ -32,7 +27,7 @@ Public Class AreaTriTests
                 f.ButtonOK.PerformClick()
             End Sub)
         Assert.Equal(1, marker)
-        Dim lines As List(Of Line) = Drawn(Of Line)()
+        Dim lines As List(Of Line) = Drawn(Of Line)().Where(Function(l) l.ObjectId <> _base).ToList()
         Assert.Equal({New Point3d(0, 0, 0), New Point3d(5, 0, 0)}, lines.Select(Function(l) l.StartPoint))
         Assert.All(lines, Sub(l) Assert.True(l.EndPoint.DistanceTo(New Point3d(1.8, 2.4, 0)) < 0.000000001))
         Dim texts As List(Of DBText) = Drawn(Of DBText)()
@@ -55,6 +50,6 @@ Public Class AreaTriTests
             End Sub)
         Assert.True(cleared)
         Assert.Equal({"入力された長さでは三角形は作図できません", "始点側の辺の長さを入力してください"}, UI.Messages)
-        Assert.Empty(Drawn(Of Entity)())
+        Assert.Single(Drawn(Of Entity)())
     End Sub
 End Class

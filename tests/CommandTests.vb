@@ -72,8 +72,7 @@ Public Class CommandTests
         Dim a As ObjectId = AddLine(0, 0, 1, 0), b As ObjectId = AddLine(0, 1, 1, 1)
         Input("all" & vbLf & vbLf)
         Host.Execute("ADDS_test")
-        Dim groups As DBDictionary = Doc.Database.GroupDictionaryId.GetObject(OpenMode.ForRead)
-        Dim grp As Group = groups.Cast(Of DBDictionaryEntry)().Select(Function(e) Entity(Of Group)(e.Value)).Single()
+        Dim grp As Group = Groups().Single()
         Assert.True(grp.IsAnonymous AndAlso grp.Selectable)
         Assert.Equal({a, b}, grp.GetAllEntityIds())
     End Sub

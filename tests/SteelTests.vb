@@ -15,11 +15,6 @@ Public Class SteelTests
         _location = Install()
     End Sub
 
-    Private Function Drawn(Of T As Entity)() As List(Of T)
-        Dim space As BlockTableRecord = Doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead)
-        Return space.Cast(Of ObjectId)().Select(Function(id) Entity(Of DBObject)(id)).OfType(Of T)().ToList()
-    End Function
-
     Private Shared Function Near(a As Point2d, x As Double, y As Double) As Boolean
         Return a.GetDistanceTo(New Point2d(x, y)) < 0.000001
     End Function
@@ -41,7 +36,7 @@ Public Class SteelTests
         Assert.Equal(Math.Tan(Math.PI / 8), outline.GetBulgeAt(3), 12)
         Dim mark As DBPoint = Drawn(Of DBPoint)().Single()
         Assert.Equal(("Defpoints", New Point3d(100, 100, 0)), (mark.Layer, mark.Position))
-        Dim grp As Group = CType(Doc.Database.GroupDictionaryId.GetObject(OpenMode.ForRead), DBDictionary).Cast(Of DBDictionaryEntry)().Select(Function(e) Entity(Of Group)(e.Value)).Single()
+        Dim grp As Group = Groups().Single()
         Assert.Equal({outline.ObjectId, mark.ObjectId}, grp.GetAllEntityIds())
     End Sub
 

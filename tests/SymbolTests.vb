@@ -6,11 +6,6 @@ Imports adds2009
 Public Class SymbolTests
     Inherits AcadTest
 
-    Private Function Drawn(Of T As Entity)() As List(Of T)
-        Dim space As BlockTableRecord = Doc.Database.CurrentSpaceId.GetObject(OpenMode.ForRead)
-        Return space.Cast(Of ObjectId)().Select(Function(id) Entity(Of DBObject)(id)).OfType(Of T)().ToList()
-    End Function
-
     <Fact>
     Public Sub TerminalSymbolsAreNumberedAtEachPoint()
         adds.SysVar.SysVarDouble("DIMSCALE") = 10
@@ -73,7 +68,7 @@ Public Class SymbolTests
         Assert.Equal((New Point3d(100, 100, 0), 7.5), (circle.Center, circle.Radius))
         Assert.Equal({102.5, 97.5}, Drawn(Of Line)().Select(Function(l) l.StartPoint.Y))
         Assert.Equal({"建築", Date.Today.ToString("yyyy.MM.dd"), "山田"}, Drawn(Of DBText)().Select(Function(t) t.TextString))
-        Dim grp As Group = CType(Doc.Database.GroupDictionaryId.GetObject(OpenMode.ForRead), DBDictionary).Cast(Of DBDictionaryEntry)().Select(Function(e) Entity(Of Group)(e.Value)).Single()
+        Dim grp As Group = Groups().Single()
         Assert.Equal(6, grp.NumEntities)
     End Sub
 
