@@ -245,33 +245,17 @@ Namespace Autodesk.AutoCAD.DatabaseServices
     End Class
 
     Public Class TransactionManager
-        Private ReadOnly _db As Database
-        Private ReadOnly _open As New Stack(Of Transaction)
         Friend Sub New(db As Database)
-            _db = db
         End Sub
         Public Function StartTransaction() As Transaction
-            Dim tr As New Transaction(Me)
-            _open.Push(tr)
-            Return tr
+            Return New Transaction(Me)
         End Function
-        Public ReadOnly Property TopTransaction As Transaction
-            Get
-                Return If(_open.Count > 0, _open.Peek(), Nothing)
-            End Get
-        End Property
-        Friend Sub Ended(tr As Transaction)
-            If _open.Count > 0 AndAlso _open.Peek() Is tr Then _open.Pop()
-        End Sub
         Public Function GetObject(id As ObjectId, mode As OpenMode, Optional openErased As Boolean = False, Optional forceOpenOnLockedLayer As Boolean = False) As DBObject
             If id.IsNull Then Throw New Exception(ErrorStatus.NullObjectId)
             Dim obj As DBObject = id.Target
             If obj.Erased AndAlso Not openErased Then Throw New Exception(ErrorStatus.WasErased)
             Return obj
         End Function
-        Public Sub AddNewlyCreatedDBObject(obj As DBObject, add As Boolean)
-            If TopTransaction IsNot Nothing Then TopTransaction.AddNewlyCreatedDBObject(obj, add)
-        End Sub
     End Class
 
     ''' <summary>Objects change in place; Abort (or Dispose without Commit) erases the objects the transaction created.</summary>
@@ -283,11 +267,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Friend Sub New(tm As TransactionManager)
             _tm = tm
         End Sub
-        Public ReadOnly Property TransactionManager As TransactionManager
-            Get
-                Return _tm
-            End Get
-        End Property
         Public Function GetObject(id As ObjectId, mode As OpenMode, Optional openErased As Boolean = False, Optional forceOpenOnLockedLayer As Boolean = False) As DBObject
             Return _tm.GetObject(id, mode, openErased)
         End Function
@@ -296,7 +275,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Sub
         Public Sub Commit()
             _done = True
-            _tm.Ended(Me)
         End Sub
         Public Sub Abort()
             If Not _done Then
@@ -305,7 +283,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Next
             End If
             _done = True
-            _tm.Ended(Me)
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
             Abort()

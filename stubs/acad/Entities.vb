@@ -26,21 +26,6 @@ Namespace Autodesk.AutoCAD.Colors
             If method = ColorMethod.ByBlock Then index = 0
             Return New Color(method, index)
         End Function
-        Public ReadOnly Property IsByLayer As Boolean
-            Get
-                Return ColorMethod = ColorMethod.ByLayer
-            End Get
-        End Property
-        Public Overrides Function Equals(obj As Object) As Boolean
-            Dim c As Color = TryCast(obj, Color)
-            Return c IsNot Nothing AndAlso c.ColorIndex = ColorIndex AndAlso c.ColorMethod = ColorMethod
-        End Function
-        Public Overrides Function GetHashCode() As Integer
-            Return ColorIndex
-        End Function
-        Public Overrides Function ToString() As String
-            Return If(IsByLayer, "BYLAYER", If(ColorIndex = 0, "BYBLOCK", ColorIndex.ToString()))
-        End Function
     End Class
 
 End Namespace
@@ -240,7 +225,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private ReadOnly _points As New List(Of Point2d)
         Private ReadOnly _bulges As New List(Of Double)
         Public Property Closed As Boolean
-        Public Property Elevation As Double
         Friend Overrides ReadOnly Property DxfName As String
             Get
                 Return "LWPOLYLINE"
@@ -267,11 +251,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Property
         Public Overrides Function GetPointAtParameter(value As Double) As Point3d
             Dim p As Point2d = _points(CInt(Math.Floor(value)) Mod _points.Count)
-            Return New Point3d(p.X, p.Y, Elevation)
+            Return New Point3d(p.X, p.Y, 0)
         End Function
         Public Overrides Sub TransformBy(transform As Matrix3d)
             For i As Integer = 0 To _points.Count - 1
-                Dim p As Point3d = New Point3d(_points(i).X, _points(i).Y, Elevation).TransformBy(transform)
+                Dim p As Point3d = New Point3d(_points(i).X, _points(i).Y, 0).TransformBy(transform)
                 _points(i) = New Point2d(p.X, p.Y)
             Next
         End Sub

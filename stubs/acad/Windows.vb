@@ -132,7 +132,6 @@ Namespace Autodesk.Windows
         Public Property Buttons As New List(Of TaskDialogButton)
         Public Property CommonButtons As TaskDialogCommonButtons
         Public Property DefaultRadioButton As Integer
-        Public Property DefaultButton As Integer
         Public Property MainIcon As TaskDialogIcon
         Public Property Width As Integer
 
@@ -169,7 +168,7 @@ Namespace Autodesk.Windows
             Next
             If FooterText <> "" Then out.WriteLine(FooterText)
             out.WriteLine("  " & String.Join("  ", labels))
-            Dim firstButton As Integer = If(DefaultButton <> 0, DefaultButton, If(ids.Count > 0, ids(0), 1))
+            Dim firstButton As Integer = If(ids.Count > 0, ids(0), 1)
             Dim button As Integer = ReadId("ボタン <" & firstButton & ">: ", firstButton, ids)
             Return If(button = 0, 2, button)
         End Function
