@@ -171,9 +171,14 @@ Friend Module UI
                 Handled.Add(f)
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 Dim buttons As Button() = CType(f.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Button())
-                Dim press As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.DialogResult = Answer)
-                If press Is Nothing Then press = buttons.First(Function(b) b IsNot Nothing)
-                press.PerformClick()
+                ' Mono's message box buttons carry no DialogResult: each one's caption names the answer it gives.
+                Dim press As Button = buttons.FirstOrDefault(Function(b) b IsNot Nothing AndAlso b.Text = Answer.ToString())
+                If press Is Nothing Then
+                    Failure = New Exception("No button " & Answer.ToString() & " in the message box " & Messages.Last())
+                    f.Close()
+                Else
+                    press.PerformClick()
+                End If
                 Continue For
             End If
             Dim i As Integer = Steps.FindIndex(Function(s) s.Key(f))

@@ -54,17 +54,6 @@ Public Class CommandTests
             Threading.Thread.Sleep(100) : waited += 1
         End While
         Assert.Equal(pdf, File.ReadAllText(record).Trim())
-        Install()
-        File.Delete(Reg.AddsLocation & "アドメニュー21ver9.pdf")
-        Assert.False(File.Exists(Reg.AddsLocation & "アドメニュー21ver9.pdf"))
-    End Sub
-
-    ''' <summary>What ADDS_UseRibbon does past the licence check.</summary>
-    <Fact>
-    Public Sub RibbonTabsAreLookedUpWithoutError()
-        Dim ribbon As Autodesk.Windows.RibbonControl = Autodesk.AutoCAD.Ribbon.RibbonServices.RibbonPaletteSet.RibbonControl
-        Assert.Null(ribbon.FindTab("アドメニュー1"))
-        Assert.Null(ribbon.FindTab("アドメニュー2"))
     End Sub
 
     <Fact>

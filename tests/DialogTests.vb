@@ -56,14 +56,19 @@ Public Class DialogTests
         Assert.Equal("メニュー グループ ADDLAYERS が読み込まれていません", UI.Messages.Single())
         App.MenuGroups.Load(IO.Path.Combine(Install(), "UserDataCache", "AddLayers.CUI"))
         Dim toolbar As Autodesk.AutoCAD.Interop.AcadToolbar = App.MenuGroups.Item("ADDLAYERS").Toolbars.Item("Add_Layers")
-        Dim listed As Object() = Nothing
-        Run(Of FrmSetlyrTB)(Sub(f)
-                                listed = {f.CheckedListBoxToolbars.Items(0), f.CheckedListBoxToolbars.GetItemChecked(0)}
-                                f.CheckedListBoxToolbars.SetItemChecked(0, False)
-                                f.ButtonOK.PerformClick()
-                            End Sub)
-        Assert.Equal(New Object() {"Add_Layers", True}, listed)
+        Dim tick = Function(ticked As Boolean) As Object()
+                       Dim listed As Object() = Nothing
+                       Run(Of FrmSetlyrTB)(Sub(f)
+                                               listed = {f.CheckedListBoxToolbars.Items(0), f.CheckedListBoxToolbars.GetItemChecked(0)}
+                                               f.CheckedListBoxToolbars.SetItemChecked(0, ticked)
+                                               f.ButtonOK.PerformClick()
+                                           End Sub)
+                       Return listed
+                   End Function
+        Assert.Equal(New Object() {"Add_Layers", True}, tick(False))
         Assert.False(toolbar.Visible)
+        Assert.Equal(New Object() {"Add_Layers", False}, tick(True))
+        Assert.True(toolbar.Visible)
     End Sub
 
     <Fact>
@@ -93,13 +98,14 @@ Public Class DialogTests
 
     <Fact>
     Public Sub ChosenAnnotationScaleBecomesCurrent()
+        adds.SysVar.SysVarString("CANNOSCALE") = "1:100"
         Dim shown As Object = Nothing
         Run(Of FrmAnnotationScale)(Sub(f)
                                        shown = f.ListBoxScale.SelectedItem
                                        f.ListBoxScale.SelectedItem = "1:50"
                                        f.ButtonOK.PerformClick()
                                    End Sub)
-        Assert.Equal("1:1", shown)
+        Assert.Equal("1:100", shown)
         Assert.Equal("1:50", adds.SysVar.SysVarString("CANNOSCALE"))
         Assert.Equal(0.02, adds.SysVar.SysVarDouble("CANNOSCALEVALUE"), 12)
     End Sub

@@ -24,6 +24,7 @@ Public Class ObjectTests
     <Fact>
     Public Sub IsolateHideAndShowAll()
         Dim a As ObjectId = AddLine(0, 0, 1, 0), b As ObjectId = AddLine(0, 1, 1, 1), c As ObjectId = AddLine(0, 2, 1, 2)
+        Assert.True(IsolateView.AddsUnIsolateObjects())
         Input(HandlesOf(a))
         Assert.True(IsolateView.AddsIsolateObjects())
         AppPane.GetInstance().Refresh()

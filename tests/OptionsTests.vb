@@ -25,19 +25,22 @@ Public Class OptionsTests
             Reg.SetEnvA(pair(0), pair(1))
         Next
         Dim template As String = Path.Combine(adds.Tools.AcadTemplateDwgPath, "adds.dwt")
-        File.WriteAllText(template, "")
+        For Each name As String In {"adds.dwt", "adds3D.dwt", "adds3D_A.dwt"}
+            File.WriteAllText(Path.Combine(adds.Tools.AcadTemplateDwgPath, name), "")
+        Next
         adds.Tools.AcadQNewTemplateFile = template
         Dim shown As ControlOptions = Nothing
         UI.OnForm(Of Form)(Sub(f)
                                Dim tabs As TabControl = UI.Find(Of TabControl)(f, "Tabs")
                                Assert.Equal("アドメニュー", tabs.TabPages(10).Text)
                                shown = tabs.TabPages(10).Controls.OfType(Of ControlOptions)().Single()
-                               Assert.Equal({True, True, False, True, False, True, True},
+                               Assert.Equal({True, True, False, True, False, True, True, True},
                                             {shown.CheckBoxUseAddmenu.Checked, shown.CheckBoxToolbar.Checked, shown.CheckBoxMenubar.Checked,
-                                             shown.CheckBoxRibbon.Checked, shown.CheckBoxAnno.Checked, shown.RadioButton1.Checked, shown.RadioButtonLayout.Checked})
+                                             shown.CheckBoxRibbon.Checked, shown.CheckBoxAnno.Checked, shown.RadioButton1.Checked, shown.RadioButtonLayout.Checked, shown.RadioButton2.Enabled})
                                Assert.Equal(template, shown.TextBoxTemplateFile.Text)
                                shown.CheckBoxToolbar.Checked = False
                                shown.CheckBoxAnno.Checked = True
+                               shown.RadioButton2.Checked = True
                                shown.RadioButtonModel.Checked = True
                                UI.Answer = DialogResult.Yes
                                UI.Find(Of Button)(f, "ButtonOK").PerformClick()
@@ -52,7 +55,7 @@ Public Class OptionsTests
         Assert.Equal(1, adds.SysVar.SysVarInteger("DIMANNO"))
         Assert.True(adds.Tools.getTextStyleAnno("Standard") And adds.Tools.getMLeaderStyleAnno("Standard"))
         Assert.Equal(0, adds.SysVar.SysVarInteger("SAVEFIDELITY"))
-        Assert.Equal(Path.Combine(adds.Tools.AcadTemplateDwgPath, "adds_A.dwt"), adds.Tools.AcadQNewTemplateFile)
+        Assert.Equal(Path.Combine(adds.Tools.AcadTemplateDwgPath, "adds3D_A.dwt"), adds.Tools.AcadQNewTemplateFile)
         RunSent()
         Assert.Contains("""_RIBBON""", Output)
     End Sub

@@ -23,14 +23,14 @@ Public Class SteelTests
     Public Sub HBeamWithFilletsIsAGroupedOutlineAndPoint()
         Input("100,100" & vbLf & vbLf)
         Run(Of FrmSteel)(Sub(f)
-                             f.ComboBoxName.SelectedItem = "H-200×200×8×12"
+                             f.ComboBoxName.SelectedItem = "H-300×150×6.5×9"
                              f.RadioButtonMC.Checked = True
                              f.ButtonOK.PerformClick()
                          End Sub, Sub(f) f.TabControl1.SelectTab(0))
         Dim outline As Polyline = Drawn(Of Polyline)().Single()
         Assert.True(outline.Closed)
         Assert.Equal(20, outline.NumberOfVertices)
-        Assert.True(Near(outline.GetPoint2dAt(0), 100, 0) AndAlso Near(outline.GetPoint2dAt(1), 0, 0))
+        Assert.True(Near(outline.GetPoint2dAt(0), 100, -50) AndAlso Near(outline.GetPoint2dAt(1), 25, -50))
         Dim bulged As Integer() = Enumerable.Range(0, 20).Where(Function(i) outline.GetBulgeAt(i) <> 0).ToArray()
         Assert.Equal({3, 6, 13, 16}, bulged)
         Assert.Equal(Math.Tan(Math.PI / 8), outline.GetBulgeAt(3), 12)
@@ -44,6 +44,7 @@ Public Class SteelTests
     Public Sub TurnedHBeamWithoutFilletHasSixteenVertices()
         Input("0,0" & vbLf & vbLf)
         Run(Of FrmSteel)(Sub(f)
+                             f.ComboBoxName.SelectedItem = "H-300×150×6.5×9"
                              f.TextBoxP5.Text = "0"
                              f.ButtonOK.PerformClick()
                          End Sub, Sub(f)
@@ -52,9 +53,9 @@ Public Class SteelTests
                                   End Sub)
         Dim outline As Polyline = Drawn(Of Polyline)().Single()
         Assert.Equal(16, outline.NumberOfVertices)
-        Assert.True(Near(outline.GetPoint2dAt(0), 0, 50), outline.GetPoint2dAt(0).ToString())
+        Assert.True(Near(outline.GetPoint2dAt(0), 0, 75), outline.GetPoint2dAt(0).ToString())
         Dim p As Point3d = Drawn(Of DBPoint)().Single().Position
-        Assert.True(Near(New Point2d(p.X, p.Y), -50, 50))
+        Assert.True(Near(New Point2d(p.X, p.Y), -150, 75))
     End Sub
 
     <Fact>
@@ -102,13 +103,17 @@ Public Class SteelTests
                              f.TextBoxP1.Text = "250" : f.TextBoxP2.Text = "125" : f.TextBoxP3.Text = "6" : f.TextBoxP4.Text = "9" : f.TextBoxP5.Text = "8"
                              f.ButtonSave1.PerformClick()
                              added = CatalogNames()
-                             f.ComboBoxName.SelectedItem = "H-250×125×6×9"
+                             f.ComboBoxName.SelectedItem = "H-150×150×7×10"
+                             UI.Answer = Windows.Forms.DialogResult.No
+                             f.ButtonDel1.PerformClick()
                              UI.Answer = Windows.Forms.DialogResult.Yes
                              f.ButtonDel1.PerformClick()
                          End Sub)
         Assert.Equal("H-250×125×6×9", added.Last())
-        Assert.DoesNotContain("H-250×125×6×9", CatalogNames())
-        Assert.Equal(added.Length - 1, CatalogNames().Length)
+        Dim listed As String() = Nothing
+        Run(Of FrmSteel)(Sub(f) listed = f.ComboBoxName.Items.Cast(Of String)().ToArray())
+        Assert.Equal(added.Where(Function(n) n <> "H-150×150×7×10").OrderBy(Function(n) n), listed)
+        Assert.DoesNotContain("データファイルの読込みに失敗しました", Output)
     End Sub
 
     <Fact>
@@ -135,5 +140,8 @@ Public Class SteelTests
         Dim restored As Object() = Nothing
         Run(Of FrmSteel)(Sub(f) restored = {f.ComboBoxName.Text, f.RadioButtonTR.Checked, f.TypeText.Checked})
         Assert.Equal(New Object() {"H-200×200×8×12", True, True}, restored)
+        Dim pipe As String = Nothing
+        Run(Of FrmSteel)(Sub(f) pipe = f.ComboBoxName.Text, Sub(f) f.TabControl1.SelectTab(1))
+        Assert.Equal("φ114.3×4.5", pipe)
     End Sub
 End Class

@@ -35,7 +35,8 @@ Public Class SymbolTests
 
     <Fact>
     Public Sub ItemSymbolsStandInARow()
-        Input("0,0" & vbLf & "1,0" & vbLf)
+        adds.SysVar.SysVarDouble("DIMSCALE") = 2
+        Input("0,0" & vbLf & "3,4" & vbLf)
         Run(Of FrmKsin)(Sub(f)
                             f.TextBoxCount.Text = "0"
                             f.ButtonOK.PerformClick()
@@ -46,7 +47,7 @@ Public Class SymbolTests
                         End Sub)
         Assert.Equal({"個数は 1 以上の整数で入力してください", "間隔は 0 より大きい数字で入力してください"}, UI.Messages)
         Assert.Equal({"1", "2", "3", "4"}, Drawn(Of DBText)().Select(Function(t) t.TextString))
-        Assert.Equal({0.0, 10.0, 20.0, 30.0}, Drawn(Of Circle)().Select(Function(c) c.Center.X))
+        Assert.Equal({(0.0, 0.0), (12.0, 16.0), (24.0, 32.0), (36.0, 48.0)}, Drawn(Of Circle)().Select(Function(c) (Math.Round(c.Center.X, 9), Math.Round(c.Center.Y, 9))))
     End Sub
 
     Private Function Stamp(Of T As {FrmStamp, New})(type As Func(Of FrmStamp, Windows.Forms.RadioButton), Optional top As String = Nothing) As Boolean

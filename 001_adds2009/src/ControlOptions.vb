@@ -253,13 +253,13 @@ Public Partial Class ControlOptions
             RadioButtonLayout.Enabled = True
             RadioButtonModel.Enabled = True
             Label2d.Text = "adds_A.dwt"
-            Label3d.Text = "adds3d_A.dwt"
+            Label3d.Text = "adds3D_A.dwt"
         Else
             Label3.Enabled = False
             RadioButtonLayout.Enabled = False
             RadioButtonModel.Enabled = False
             Label2d.Text = "adds.dwt"
-            Label3d.Text = "adds3d.dwt"
+            Label3d.Text = "adds3D.dwt"
         End If
         ' Only the built-in choices follow the label change. A custom path stays as it is.
         If RadioButton1.Checked Then

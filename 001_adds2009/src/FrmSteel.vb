@@ -120,7 +120,7 @@ Public Class FrmSteel
             ' This throws when the catalog gave no names, and the catch above then skips the rest
             ' of loading.
             ComboBoxName.SelectedIndex = 0
-            If sname <> String.Empty Then ComboBoxName.Text = sname
+            If sname <> String.Empty AndAlso ComboBoxName.Items.Contains(sname) Then ComboBoxName.Text = sname
 
             Dim spoint As String = String.Empty
             spoint = AcadReg.GetEnvA("SteelPonit")
@@ -386,9 +386,7 @@ Public Class FrmSteel
             Dim strXPath As String = "Sections/Section[Name='" & secname & "']"
             Dim xmlNode As XmlNode = _XmlDoc.SelectSingleNode(strXPath)
 
-            ' RemoveAll clears the node's children and attributes. The empty Section element
-            ' itself stays in the document.
-            xmlNode.RemoveAll()
+            xmlNode.ParentNode.RemoveChild(xmlNode)
 
             'コンボボックスから該当データを削除
             ComboBoxName.Items.RemoveAt(ComboBoxName.SelectedIndex)

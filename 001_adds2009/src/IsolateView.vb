@@ -28,10 +28,11 @@ Module IsolateView
     End Function
 
     ''' <summary>
-    ''' 現在の空間の非表示の図形をすべて表示する（非表示の図形がなければ False）
+    ''' 現在の空間の非表示の図形をすべて表示する（非表示の図形がなくても True）
     ''' </summary>
     Friend Function AddsUnIsolateObjects() As Boolean
-        Return SetVisible(Function(id) True, True) > 0
+        SetVisible(Function(id) True, True)
+        Return True
     End Function
 
     ''' <summary>
