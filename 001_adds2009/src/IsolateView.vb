@@ -36,11 +36,10 @@ Module IsolateView
     End Function
 
     ''' <summary>
-    ''' 現在の空間の図形のうち対象の表示を変え、変えた数を返す
+    ''' 現在の空間の図形のうち対象の表示を変える
     ''' </summary>
-    Private Function SetVisible(ByVal Target As Func(Of ObjectId, Boolean), ByVal Visible As Boolean) As Integer
+    Private Sub SetVisible(ByVal Target As Func(Of ObjectId, Boolean), ByVal Visible As Boolean)
         Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
-        Dim count As Integer = 0
         Using tr As Transaction = db.TransactionManager.StartTransaction()
             Dim space As BlockTableRecord = tr.GetObject(db.CurrentSpaceId, OpenMode.ForRead)
             For Each id As ObjectId In space
@@ -48,12 +47,10 @@ Module IsolateView
                 If Target(id) And ent.Visible <> Visible Then
                     ent.UpgradeOpen()
                     ent.Visible = Visible
-                    count += 1
                 End If
             Next
             tr.Commit()
         End Using
-        Return count
-    End Function
+    End Sub
 
 End Module
