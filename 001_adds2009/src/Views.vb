@@ -11,18 +11,7 @@ Module Views
     ''' ビュー名の一覧（ビューがなければ False）
     ''' </summary>
     Friend Function getViewNames(ByRef ViewNames As ArrayList) As Boolean
-        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
-        Dim names As New ArrayList
-        Using tr As Transaction = db.TransactionManager.StartTransaction()
-            Dim viewTbl As ViewTable = tr.GetObject(db.ViewTableId, OpenMode.ForRead)
-            For Each id As ObjectId In viewTbl
-                names.Add(CType(tr.GetObject(id, OpenMode.ForRead), ViewTableRecord).Name)
-            Next
-            tr.Commit()
-        End Using
-        If names.Count = 0 Then Return False
-        ViewNames = names
-        Return True
+        Return adds.Tools.GetTableNames(Application.DocumentManager.MdiActiveDocument.Database.ViewTableId, ViewNames)
     End Function
 
     ''' <summary>

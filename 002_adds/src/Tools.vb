@@ -210,7 +210,7 @@ Public Class Tools
         Return GetTableNames(Application.DocumentManager.MdiActiveDocument.Database.TextStyleTableId, TextStyleNames)
     End Function
 
-    Private Shared Function GetTableNames(ByVal TableId As ObjectId, ByRef Names As ArrayList) As Boolean
+    Public Shared Function GetTableNames(ByVal TableId As ObjectId, ByRef Names As ArrayList) As Boolean
         Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
         Dim list As New ArrayList
         Using tr As Transaction = db.TransactionManager.StartTransaction()
