@@ -97,8 +97,12 @@ Public Class SteelTests
 
     <Fact>
     Public Sub RegisterAddsASectionAndDeleteRemovesIt()
+        Dim catalog As String = Path.Combine(_location, "LISP", "Catalog", "H形鋼.xml")
+        File.WriteAllText(catalog, File.ReadAllText(catalog).Replace("<Sections>", "<Sections><Section />"))
         Dim added As String() = Nothing
         Run(Of FrmSteel)(Sub(f)
+                             f.ComboBoxName.Text = "H-100×100×6×8"
+                             f.ButtonSave1.PerformClick()
                              f.ComboBoxName.Text = "H-250×125×6×9"
                              f.TextBoxP1.Text = "250" : f.TextBoxP2.Text = "125" : f.TextBoxP3.Text = "6" : f.TextBoxP4.Text = "9" : f.TextBoxP5.Text = "8"
                              f.ButtonSave1.PerformClick()
@@ -108,8 +112,13 @@ Public Class SteelTests
                              f.ButtonDel1.PerformClick()
                              UI.Answer = Windows.Forms.DialogResult.Yes
                              f.ButtonDel1.PerformClick()
+                             f.ComboBoxName.Text = "H-1×1×1×1"
+                             f.ButtonDel1.PerformClick()
                          End Sub)
+        Assert.Equal("部材名が重複しています。", UI.Messages.First())
+        Assert.Single(added, "H-100×100×6×8")
         Assert.Equal("H-250×125×6×9", added.Last())
+        Assert.Contains("部材名の削除に失敗しました", Output)
         Dim listed As String() = Nothing
         Run(Of FrmSteel)(Sub(f) listed = f.ComboBoxName.Items.Cast(Of String)().ToArray())
         Assert.Equal(added.Where(Function(n) n <> "H-150×150×7×10").OrderBy(Function(n) n), listed)
@@ -123,9 +132,15 @@ Public Class SteelTests
                              f.TextBoxP1.Text = "0"
                              f.ButtonOK.PerformClick()
                              f.TextBoxP1.Text = "せい"
-                             Assert.Throws(Of InvalidCastException)(Sub() f.ButtonOK.PerformClick())
+                             f.ButtonOK.PerformClick()
+                             f.TextBoxP1.Text = "100"
+                             f.TextBoxP5.Text = ""
+                             f.ButtonOK.PerformClick()
+                             f.TextBoxP5.Text = "0"
+                             f.TextBoxRotate.Text = "右"
+                             f.ButtonOK.PerformClick()
                          End Sub)
-        Assert.Equal("パラメータは 0 より大きい数字を入れてください", UI.Messages.Single())
+        Assert.Equal(Enumerable.Repeat("パラメータは 0 より大きい数字を入れてください", 4), UI.Messages)
         Assert.Empty(Drawn(Of Entity)())
     End Sub
 

@@ -299,8 +299,7 @@ Public Partial Class ControlOptions
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' The box is cleared first, so cancelling the dialog leaves it empty.
-        TextBoxTemplateFile.Text = ""
+        ' Cancelling the dialog leaves the box as it was.
 
         Dim FileOpenDialog As OpenFileDialog = Me.OpenFileDialog1
         FileOpenDialog.Filter = "図面テンプレート (*.dwt)|*.dwt"

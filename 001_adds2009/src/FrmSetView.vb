@@ -23,6 +23,7 @@ Public Class FrmSetView
             End If
 
         Catch ex As System.Exception
+            Message.ErrMessage(ex, "ビュー名の取得に失敗しました")
         End Try
     End Sub
 

@@ -171,8 +171,7 @@ Public Class FrmSteel
 
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
 
-        ' CheckInputData is called before the name check, and its CDbl throws on empty or
-        ' non-numeric text.
+        ' CheckInputData is called before the name check, and rejects empty or non-numeric text.
         If CheckInputData() = False Then
             CriticalMessage("パラメータは 0 より大きい数字を入れてください")
             Exit Sub
@@ -385,6 +384,11 @@ Public Class FrmSteel
         If res = MsgBoxResult.Yes Then
             Dim strXPath As String = "Sections/Section[Name='" & secname & "']"
             Dim xmlNode As XmlNode = _XmlDoc.SelectSingleNode(strXPath)
+            ' A typed name that is not in the catalog has nothing to delete.
+            If xmlNode Is Nothing Then
+                ErrMessage("部材名の削除に失敗しました")
+                Exit Sub
+            End If
 
             xmlNode.ParentNode.RemoveChild(xmlNode)
 
@@ -431,8 +435,8 @@ Public Class FrmSteel
 
             _MainXmlNode = _XMLadds.RootXmlNode
 
-            'ノードリストの作成
-            Dim xmlNodeList As XmlNodeList = _XmlDoc.SelectNodes("Sections/Section")
+            'ノードリストの作成 (a Section without a Name is skipped)
+            Dim xmlNodeList As XmlNodeList = _XmlDoc.SelectNodes("Sections/Section[Name]")
             For Each xmlNode As XmlNode In xmlNodeList
                 Dim xmlElement As XmlElement = xmlNode
                 If xmlElement.GetElementsByTagName("Name")(0).InnerText = strName Then
@@ -450,19 +454,25 @@ Public Class FrmSteel
     Private Function CheckInputData() As Boolean
 
         CheckInputData = True
-        Select Case TabControl1.SelectedIndex
-            Case 0 'H型鋼
-                ' The fillet (P5) is not checked, because 0 is valid and means a section without
-                ' fillets. Non-numeric text makes CDbl throw here.
-                If (CDbl(TextBoxP1.Text) <= 0 Or CDbl(TextBoxP2.Text) <= 0 Or _
-                    (CDbl(TextBoxP3.Text) <= 0 Or CDbl(TextBoxP4.Text) <= 0)) Then
-                    CheckInputData = False
-                End If
-            Case 1 '鋼管
-                If (CDbl(TextBoxP1.Text) <= 0 Or CDbl(TextBoxP2.Text) <= 0) Then
-                    CheckInputData = False
-                End If
-        End Select
+        ' Empty or non-numeric text makes CDbl throw, and counts as a wrong parameter.
+        Try
+            Select Case TabControl1.SelectedIndex
+                Case 0 'H型鋼
+                    ' The fillet (P5) and the rotation are only checked for a number, because 0 is
+                    ' valid: a section without fillets, or not turned.
+                    If (CDbl(TextBoxP1.Text) <= 0 Or CDbl(TextBoxP2.Text) <= 0 Or _
+                        (CDbl(TextBoxP3.Text) <= 0 Or CDbl(TextBoxP4.Text) <= 0)) Or _
+                        Not IsNumeric(TextBoxP5.Text) Or Not IsNumeric(TextBoxRotate.Text) Then
+                        CheckInputData = False
+                    End If
+                Case 1 '鋼管
+                    If (CDbl(TextBoxP1.Text) <= 0 Or CDbl(TextBoxP2.Text) <= 0) Then
+                        CheckInputData = False
+                    End If
+            End Select
+        Catch ex As InvalidCastException
+            CheckInputData = False
+        End Try
 
     End Function
 
@@ -747,7 +757,7 @@ Public Class FrmSteel
                 _MainXmlNode = _XMLadds.RootXmlNode
 
                 'ノードリストの作成
-                xmlNodeList = _XmlDoc.SelectNodes("Sections/Section")
+                xmlNodeList = _XmlDoc.SelectNodes("Sections/Section[Name]")
 
                 'コンボリスト削除
                 ComboBoxName.Items.Clear()
@@ -755,8 +765,7 @@ Public Class FrmSteel
                 '部材名
                 For Each xmlNode As XmlNode In xmlNodeList
                     xmlElement = xmlNode
-                    ' Every Section needs a Name child. Indexing an empty list gives Nothing, so
-                    ' InnerText throws.
+                    ' Only Sections with a Name child are listed.
                     strName = xmlElement.GetElementsByTagName("Name")(0).InnerText
                     ComboBoxName.Items.Add(strName)
                 Next xmlNode '次々とノードを取得する
