@@ -78,4 +78,13 @@ Public Class StartupTests
         Host.Execute("NEW")
         Assert.Equal(" 全表示中 ", Pane().Text)
     End Sub
+
+    <Fact>
+    Public Sub InstallFolderKeptForTheUserIsReadAtTheNextStart()
+        Dim key As String = "Software\TalvaTec\AddMenu21\Ver9\2009"
+        Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree(key, False)
+        Microsoft.Win32.Registry.CurrentUser.CreateSubKey(key).SetValue("Location", "/home/user/adds/")
+        Dim restarted As adds.AcadRegistry = CType(Activator.CreateInstance(GetType(adds.AcadRegistry), True), adds.AcadRegistry)
+        Assert.Equal("/home/user/adds/", restarted.AddsLocation)
+    End Sub
 End Class

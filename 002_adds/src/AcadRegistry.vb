@@ -226,10 +226,11 @@ Public Class AcadRegistry
         'TalvaTecがインストールされているか？　存在しない場合"" をセット
         '  HKEY_LOCAL_MACHINE のSoftware\TalvaTec\AddMenu21\Ver9\2009
         Try
-            ' Only an exception on HKEY_LOCAL_MACHINE leads to the HKEY_CURRENT_USER read. If the
-            ' key is just missing, there is no fallback and the field stays String.Empty. If the
-            ' key exists without the value, the field becomes Nothing.
+            ' A missing HKEY_LOCAL_MACHINE key, where the setter could only write for the user,
+            ' is read from HKEY_CURRENT_USER; an exception on HKEY_LOCAL_MACHINE also leads there.
+            ' If the key exists without the value, the field becomes Nothing.
             _rootKey4 = My.Computer.Registry.LocalMachine.OpenSubKey(_AddRootKey1)
+            If IsNothing(_rootKey4) Then _rootKey4 = My.Computer.Registry.CurrentUser.OpenSubKey(_AddRootKey1)
             If (Not IsNothing(_rootKey4)) Then
                 '   変数に代入
                 _addsLocation = _rootKey4.GetValue("Location")
@@ -251,6 +252,7 @@ Public Class AcadRegistry
         End Try
         Try
             _rootKey4 = My.Computer.Registry.LocalMachine.OpenSubKey(_AddRootKey1)
+            If IsNothing(_rootKey4) Then _rootKey4 = My.Computer.Registry.CurrentUser.OpenSubKey(_AddRootKey1)
             If (Not IsNothing(_rootKey4)) Then
                 '   変数に代入
                 _addsAppData = _rootKey4.GetValue("AppDataFolder")
@@ -274,6 +276,7 @@ Public Class AcadRegistry
         ' HKEY_CURRENT_USER failure is reported.
         Try
             _rootKey4 = My.Computer.Registry.LocalMachine.OpenSubKey(_AddRootKey1)
+            If IsNothing(_rootKey4) Then _rootKey4 = My.Computer.Registry.CurrentUser.OpenSubKey(_AddRootKey1)
             If (Not IsNothing(_rootKey4)) Then
                 '   変数に代入
                 _addsArchitecture = _rootKey4.GetValue("AddsArch")
@@ -369,8 +372,8 @@ Public Class AcadRegistry
             ' The write goes to HKEY_LOCAL_MACHINE first and needs write access there. If that
             ' throws, it goes to HKEY_CURRENT_USER. The field changes only after a write succeeds.
             ' If both writes fail, the field is cleared to String.Empty instead of keeping its old
-            ' value. The constructor reads HKEY_CURRENT_USER only when opening HKEY_LOCAL_MACHINE
-            ' throws.
+            ' value. The constructor reads HKEY_CURRENT_USER when the HKEY_LOCAL_MACHINE key is
+            ' missing or opening it throws.
             Try
                 'RootKey4 = "Software\TalvaTec\AddMenu21\Ver9\2009"
                 _rootKey4 = My.Computer.Registry.LocalMachine.CreateSubKey(_AddRootKey1)

@@ -870,6 +870,9 @@ Friend Class ComTools
             Return resultlist
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             Return Nothing
+        Finally
+            ' Releasing the side database closes its file.
+            If System.Runtime.InteropServices.Marshal.IsComObject(db) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(db)
         End Try
     End Function
 
@@ -883,10 +886,10 @@ Friend Class ComTools
     End Property
 
     ''' <summary>
-    ''' This checks the block table of the active document's database, not _acadDoc.
+    ''' This checks the block table of _acadDoc's database, where InsertMS and InsertPS insert.
     ''' </summary>
     Private Function IsBlockExist(ByVal Bname As String) As Boolean
-        Dim db As Database = Application.DocumentManager.MdiActiveDocument.Database
+        Dim db As Database = Document.FromAcadDocument(_acadDoc).Database
         Dim tm As TransactionManager = db.TransactionManager
         Dim myT As Transaction = tm.StartTransaction()
         Dim blockDB As New Database

@@ -26,7 +26,7 @@ Public Class MLeaderJig
     Private LeaderLineIndex As Integer
 
     Sub New(LText As String, Optional dStyle As String = "", Optional dRotate As Double = 0, Optional LyrName As String = "", Optional Color As Color = Nothing,
-            Optional TxtColor As Color = Nothing, Optional LineTypeName As String = "", Optional LinetypeScale As Double = 1.0, Optional LineWeight As LineWeight = Nothing,
+            Optional TxtColor As Color = Nothing, Optional LineTypeName As String = "", Optional LinetypeScale As Double = 1.0, Optional LineWeight As LineWeight = LineWeight.ByLayer,
             Optional Annotation As Boolean = False)
 
         ' The jig's entity is this new MLeader, and callers get it through GetEntity.

@@ -65,7 +65,8 @@ Public Class Message
     Public Shared Sub ErrMessage(ex As Exception, Optional Msg As String = "")
         Dim msgfomat As String = "（エラー）"
 
-        ' An empty message prints nothing, not even the error prefix.
+        ' With no message of its own, the exception's message is printed.
+        If Len(Msg) = 0 Then Msg = ex.Message
         If Len(Msg) > 0 Then
             msgfomat = msgfomat & Msg & ControlChars.CrLf
             AcadMessage(msgfomat)

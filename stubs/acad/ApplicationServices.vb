@@ -143,6 +143,10 @@ Namespace Autodesk.AutoCAD.ApplicationServices
                 Return _com
             End Get
         End Property
+        ''' <summary>The drawing that the COM document wraps.</summary>
+        Public Shared Function FromAcadDocument(acadDocument As Object) As Document
+            Return Application.DocumentManager.Cast(Of Document)().First(Function(d) d._com Is acadDocument)
+        End Function
         Public Function LockDocument() As DocumentLock
             Return New DocumentLock
         End Function
