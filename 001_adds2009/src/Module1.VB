@@ -304,41 +304,41 @@ Module Module1
                 Dim mbar As Autodesk.AutoCAD.Interop.AcadMenuBar = AcadDoc.Application.MenuBar
                 blnMenuBarInsert = False
                 For iMenuBarint = 0 To AcadDoc.Application.MenuBar.Count - 1
-                    If CType(mbar, Autodesk.AutoCAD.Interop.IAcadMenuBar).Item(iMenuBarint).Name = "アドメニュー (&A)" Then
+                    If mbar.Item(iMenuBarint).Name = "アドメニュー (&A)" Then
                         blnMenuBarInsert = True
                         Exit For
                     End If
                 Next
                 If Not blnMenuBarInsert Then
-                    CType(CType(mg, Autodesk.AutoCAD.Interop.IAcadMenuGroup).Menus, Autodesk.AutoCAD.Interop.IAcadPopupMenus).Item("アドメニュー (&A)").InsertInMenuBar(CType(AcadDoc.Application.MenuBar, Autodesk.AutoCAD.Interop.IAcadMenuBar).Count + 1)
+                    mg.Menus.Item("アドメニュー (&A)").InsertInMenuBar(AcadDoc.Application.MenuBar.Count + 1)
                 End If
                 If AcadReg.GetEnvA("adds_Newuser") = "1" Then
                     Dim tbs As Autodesk.AutoCAD.Interop.AcadToolbars
                     Dim tb As Autodesk.AutoCAD.Interop.AcadToolbar
-                    tbs = CType(mg, Autodesk.AutoCAD.Interop.IAcadMenuGroup).Toolbars
+                    tbs = mg.Toolbars
                     For Each tb In tbs
-                        CType(tb, Autodesk.AutoCAD.Interop.IAcadToolbar).Visible = False
+                        tb.Visible = False
                     Next
                     If AcadReg.GetEnvA("adds_UseToolbar") = "1" Then
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_文字スタイル").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_寸法スタイル").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_表スタイル").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_プロパティ").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_標準").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_作図").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_編集").Visible = True
-                        CType(tbs, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Adds_画層管理").Visible = True
+                        tbs.Item("Adds_文字スタイル").Visible = True
+                        tbs.Item("Adds_寸法スタイル").Visible = True
+                        tbs.Item("Adds_表スタイル").Visible = True
+                        tbs.Item("Adds_プロパティ").Visible = True
+                        tbs.Item("Adds_標準").Visible = True
+                        tbs.Item("Adds_作図").Visible = True
+                        tbs.Item("Adds_編集").Visible = True
+                        tbs.Item("Adds_画層管理").Visible = True
                     Else
                         AcadReg.SetEnvA("adds_UseAddmenuToolbar", "0")
                     End If
-                    CType(CType(CType(mgs, Autodesk.AutoCAD.Interop.IAcadMenuGroups).Item(strMenuGroupName2), Autodesk.AutoCAD.Interop.IAcadMenuGroup).Toolbars, Autodesk.AutoCAD.Interop.IAcadToolbars).Item("Add_Layers").Visible = True
+                    mgs.Item(strMenuGroupName2).Toolbars.Item("Add_Layers").Visible = True
                     AcadReg.SetEnvA("adds_Newuser", "0")
                 End If
             Else
 
                 For Each mg In mgs
                     If mg.Name Like strMenuGroupName Or mg.Name Like strMenuGroupName2 Then
-                        CType(mg, Autodesk.AutoCAD.Interop.IAcadMenuGroup).Unload()
+                        mg.Unload()
                     End If
                 Next
             End If

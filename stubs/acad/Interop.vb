@@ -1,5 +1,5 @@
 ' Stand-in for the host CAD system's COM automation side (not the real product): plain classes over
-' the same in-memory drawings. Where the add-in casts to an "I..." name, that name is the base class.
+' the same in-memory drawings. Where the add-in declares an "I..." type, that name is the base class.
 Imports System.IO
 Imports System.Xml
 Imports Autodesk.AutoCAD.ApplicationServices
@@ -184,21 +184,18 @@ Namespace Autodesk.AutoCAD.Interop
     End Class
 
     ''' <summary>A menu group of a loaded customization file: its popup menus and toolbars.</summary>
-    Public Class IAcadMenuGroup
+    Public Class AcadMenuGroup
         Public Property Name As String = ""
         Public ReadOnly Property Menus As New AcadPopupMenus
         Public ReadOnly Property Toolbars As New AcadToolbars
         Public Sub Unload()
             Dim app As AcadApplication = CType(Application.AcadApplication, AcadApplication)
-            app.MenuGroups.Groups.Remove(CType(Me, AcadMenuGroup))
+            app.MenuGroups.Groups.Remove(Me)
             app.MenuBar.Menus.RemoveAll(Function(m) Menus.Items.Contains(m))
         End Sub
     End Class
-    Public Class AcadMenuGroup
-        Inherits IAcadMenuGroup
-    End Class
 
-    Public Class IAcadMenuGroups
+    Public Class AcadMenuGroups
         Implements IEnumerable
         Friend ReadOnly Groups As New List(Of AcadMenuGroup) From {New AcadMenuGroup With {.Name = "ACAD"}}
         Public ReadOnly Property Count As Integer
@@ -236,9 +233,6 @@ Namespace Autodesk.AutoCAD.Interop
             Return Groups.ToList().GetEnumerator()
         End Function
     End Class
-    Public Class AcadMenuGroups
-        Inherits IAcadMenuGroups
-    End Class
 
     Public Class AcadPopupMenu
         Public Property Name As String = ""
@@ -248,7 +242,7 @@ Namespace Autodesk.AutoCAD.Interop
         End Sub
     End Class
 
-    Public Class IAcadPopupMenus
+    Public Class AcadPopupMenus
         Friend ReadOnly Items As New List(Of AcadPopupMenu)
         Default Public ReadOnly Property Item(index As Object) As AcadPopupMenu
             Get
@@ -257,11 +251,8 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
     End Class
-    Public Class AcadPopupMenus
-        Inherits IAcadPopupMenus
-    End Class
 
-    Public Class IAcadMenuBar
+    Public Class AcadMenuBar
         Friend ReadOnly Menus As New List(Of AcadPopupMenu)
         Public ReadOnly Property Count As Integer
             Get
@@ -274,19 +265,13 @@ Namespace Autodesk.AutoCAD.Interop
             End Get
         End Property
     End Class
-    Public Class AcadMenuBar
-        Inherits IAcadMenuBar
-    End Class
 
-    Public Class IAcadToolbar
+    Public Class AcadToolbar
         Public Property Name As String = ""
         Public Property Visible As Boolean
     End Class
-    Public Class AcadToolbar
-        Inherits IAcadToolbar
-    End Class
 
-    Public Class IAcadToolbars
+    Public Class AcadToolbars
         Implements IEnumerable
         Friend ReadOnly Items As New List(Of AcadToolbar)
         Public ReadOnly Property Count As Integer
@@ -303,9 +288,6 @@ Namespace Autodesk.AutoCAD.Interop
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()
         End Function
-    End Class
-    Public Class AcadToolbars
-        Inherits IAcadToolbars
     End Class
 
 End Namespace
