@@ -115,7 +115,6 @@ Module Module1
                 End If
 
                 strAddsSysDir = Path.GetDirectoryName(FindFile("add.ver"))
-                strAddsSysDir = strAddsSysDir
                 If Not IsNothing(strAddsSysDir) Then
                     AcadMessage("アドメニュー のシステムディレクトリは " + strAddsSysDir)
                 Else
@@ -158,21 +157,21 @@ Module Module1
                     End If
                 End If
                 If blnPSDirExists Then
-                    Dim StrCopyFrom As String
+                    Dim StrCopyTo As String
                     Dim StrPSFile As String = Path.Combine(strAddsLocation, "UserDataCache/Plot Styles/A1.ctb")
-                    StrCopyFrom = Path.Combine(strPSDir, "A1.ctb")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strPSDir, "A1.ctb")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrPSFile, StrCopyFrom)
+                            File.Copy(StrPSFile, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("A1.ctb のコピーができません")
                         End Try
                     End If
                     StrPSFile = Path.Combine(strAddsLocation, "UserDataCache/Plot Styles/A3.ctb")
-                    StrCopyFrom = Path.Combine(strPSDir, "A3.ctb")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strPSDir, "A3.ctb")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrPSFile, StrCopyFrom)
+                            File.Copy(StrPSFile, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("A3.ctb のコピーができません" + vbCrLf + "AutoCAD の「印刷スタイル テーブル検索パス」の設定を確認してください")
                         End Try
@@ -192,39 +191,39 @@ Module Module1
                 End If
 
                 If blnTemplateDirExists Then
-                    Dim StrCopyFrom As String
+                    Dim StrCopyTo As String
                     Dim StrTempPath As String = Path.Combine(strAddsLocation, "UserDataCache/Template/adds.dwt")
-                    StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds.dwt")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strTempLateDwgPath, "adds.dwt")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrTempPath, StrCopyFrom)
+                            File.Copy(StrTempPath, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("adds.dwt のコピーができません")
                         End Try
                     End If
                     StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds_A.dwt")
-                    StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds_A.dwt")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strTempLateDwgPath, "adds_A.dwt")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrTempPath, StrCopyFrom)
+                            File.Copy(StrTempPath, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("adds_A.dwt のコピーができません")
                         End Try
                     End If
                     StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds3D.dwt")
-                    StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds3D.dwt")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strTempLateDwgPath, "adds3D.dwt")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrTempPath, StrCopyFrom)
+                            File.Copy(StrTempPath, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("adds3D.dwt のコピーができません")
                         End Try
                     End If
                     StrTempPath = Path.Combine(strAddsLocation, "UserDataCache/Template/adds3D_A.dwt")
-                    StrCopyFrom = Path.Combine(strTempLateDwgPath, "adds3D_A.dwt")
-                    If Not File.Exists(StrCopyFrom) Then
+                    StrCopyTo = Path.Combine(strTempLateDwgPath, "adds3D_A.dwt")
+                    If Not File.Exists(StrCopyTo) Then
                         Try
-                            File.Copy(StrTempPath, StrCopyFrom)
+                            File.Copy(StrTempPath, StrCopyTo)
                         Catch ex As Exception
                             ErrMessage("adds3D_A.dwt のコピーができません" + vbCrLf + "AutoCAD の「図面テンプレート ファイルの場所」の設定を確認してください")
                         End Try
