@@ -49,14 +49,14 @@ Public Class AppPane
 
                     .Text = " 全表示中 "
                     .ToolTipText = "図形は隔離（表示）されていません"
-                    .Style = CType(2, acadwin.PaneStyles)
+                    .Style = acadwin.PaneStyles.NoBorders
                     _pushed = False
 
                 Else
 
                     .Text = "隔離表示中"
                     .ToolTipText = "図形が隔離（表示）されています"
-                    .Style = CType(8, acadwin.PaneStyles)
+                    .Style = acadwin.PaneStyles.Command
                     _pushed = True
 
                 End If

@@ -153,7 +153,6 @@ Public Class ControlViewByObj
             ' ends it without changes.
             If myList.Count > 0 Then
                 Dim id As ObjectId
-                Dim myAppPane As Global.adds2009.AppPane
                 Try
                     Dim myCheckBox As System.Windows.Forms.CheckBox = CType(sender, System.Windows.Forms.CheckBox)
                     For Each id In myList
@@ -175,8 +174,7 @@ Public Class ControlViewByObj
                 acTrans.Commit()
                 ' The redraw and the pane refresh run only after the commit.
                 Application.UpdateScreen()
-                myAppPane = AppPane.GetInstance
-                myAppPane.Refresh()
+                AppPane.GetInstance.Refresh()
             End If
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
             acTrans.Abort()

@@ -2557,8 +2557,7 @@ Namespace Adds2009
                 If IsolateView.AddsIsolateObjects Then
                     ' The pane is taken from its shared instance, so the refresh applies to the
                     ' one pane every visibility command updates.
-                    Dim OP = AppPane.GetInstance
-                    OP.Refresh()
+                    AppPane.GetInstance.Refresh()
                 Else
                     Message.ErrMessage("ADDS_IsolateObjects コマンドでエラー")
                 End If
@@ -2581,8 +2580,7 @@ Namespace Adds2009
                 ' The same pattern as ADDS_IsolateObjects: refresh on True, and a plain message on
                 ' False.
                 If IsolateView.AddsHideObjects Then
-                    Dim OP = AppPane.GetInstance
-                    OP.Refresh()
+                    AppPane.GetInstance.Refresh()
                 Else
                     Message.ErrMessage("ADDS_HideObjects コマンドでエラー")
                 End If
@@ -2605,8 +2603,7 @@ Namespace Adds2009
                 ' The same pattern again. All three visibility commands refresh the pane only
                 ' after a successful change.
                 If IsolateView.AddsUnIsolateObjects Then
-                    Dim OP = AppPane.GetInstance
-                    OP.Refresh()
+                    AppPane.GetInstance.Refresh()
                 Else
                     Message.ErrMessage("ADDS_UnIsolateObjects コマンドでエラー")
                 End If

@@ -222,8 +222,7 @@ Public Class ExtensionApplication
                 AddHandler Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.DocumentActivated, AddressOf callback_DocumentActivated
                 ' Refresh once for the drawing that is already active. Later activations refresh
                 ' through the handler.
-                Dim appPane As AppPane = AppPane.GetInstance()
-                appPane.Refresh()
+                AppPane.GetInstance().Refresh()
 
                 adds.Message.AcadMessage("初期化しました")
 
@@ -256,8 +255,7 @@ Public Class ExtensionApplication
         ' Exceptions are caught here so that none escapes from the DocumentActivated event into
         ' AutoCAD.
         Try
-            Dim appPane As AppPane = AppPane.GetInstance()
-            appPane.Refresh()
+            AppPane.GetInstance().Refresh()
         Catch exp As System.Exception
             adds.Message.ErrMessage(exp, "DocumentActivated リアクターを設定できません")
             Exit Sub
