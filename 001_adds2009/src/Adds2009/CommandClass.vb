@@ -101,9 +101,7 @@ Namespace Adds2009
         Public Sub ADDS_OPTIONS()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                ' The initial value is always overwritten by one of the two branches below. It
-                ' only matters if the If is removed.
-                Dim s As String = "+OPTIONS 10"
+                Dim s As String
                 ' Option Compare Text at the top of the file makes InStr ignore case here, so any
                 ' capitalisation of the product name in the caption matches. InStr returns 0 when
                 ' the text is absent and its 1-based position otherwise, so a caption that begins
@@ -136,19 +134,18 @@ Namespace Adds2009
                 ' TILEMODE is nonzero when the Model tab is current and 0 when a layout is
                 ' current. The command picks the model-space or the layout form from it.
                 Dim tilemode As Integer = SysVar.SysVarInteger("TILEMODE")
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 If tilemode <> 0 Then
                     Using Fm As New FrmSetDwg_Model
                         ' ShowModalDialog parents the form to the AutoCAD main window and does not
                         ' return until the form closes. The Using block then disposes the form, so
                         ' any form state must be read before End Using.
-                        DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                     End Using
                 Else
                     ' The layout variant is chosen whenever TILEMODE is 0, that is, whenever a
                     ' layout tab is current.
                     Using Fm As New FrmSetDwg_Layout
-                        DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                     End Using
                 End If
 
@@ -167,11 +164,10 @@ Namespace Adds2009
         Public Sub ADDS_SETTOOLBARS()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmSetlyrTB
                     ' The form does all its work while it is shown. Nothing after the dialog
                     ' depends on the result.
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -189,9 +185,8 @@ Namespace Adds2009
         Public Sub ADDS_SetView()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmSetView
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -211,14 +206,13 @@ Namespace Adds2009
                 If ProtectCheck() = False Then Exit Sub
 
                 Dim tilemode As Integer = SysVar.SysVarInteger("TILEMODE")
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 ' Viewports exist only on layouts, so on the Model tab this command shows a
                 ' message and opens no form.
                 If tilemode <> 0 Then
                     Message.CriticalMessage("｢ビューポート設定｣はモデルタブでは使えません")
                 Else
                     Using Fm As New FrmSet_ViewPorts
-                        DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                        Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                     End Using
                 End If
 
@@ -277,13 +271,10 @@ Namespace Adds2009
         ''' <remarks></remarks>
         <Autodesk.AutoCAD.Runtime.CommandMethod("Adds", "ADDS_PURGEA", CommandFlags.Modal)> _
         Public Sub ADDS_PURGEA()
-            Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
-            ' The result is declared outside Try here, unlike most dialog commands. It is only
-            ' assigned inside the Using block.
             Try
                 If ProtectCheck() = False Then Exit Sub
                 Using Fm As New FrmPurgeA
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -303,11 +294,10 @@ Namespace Adds2009
         ''' <remarks></remarks>
         <Autodesk.AutoCAD.Runtime.CommandMethod("Adds", "ADDS_AREATRI", CommandFlags.Modal)> _
         Public Sub ADDS_AreaTri()
-            Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
             Try
                 If ProtectCheck() = False Then Exit Sub
                 Using Fm As New FrmAreaTri
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -421,9 +411,8 @@ Namespace Adds2009
         Public Sub ADDS_CreateView()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmCreateView
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -550,9 +539,8 @@ Namespace Adds2009
             ' never seen by users, and the error text below names the command differently again.
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmLayerChange
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -849,9 +837,8 @@ Namespace Adds2009
         Public Sub ADDS_TSIN()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmTsin
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -869,9 +856,8 @@ Namespace Adds2009
         Public Sub ADDS_TSIN2()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmKsin
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2059,7 +2045,6 @@ Namespace Adds2009
         Public Sub ADDS_STAMP1()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmStamp
                     ' The stamp type is chosen before the dialog opens. This one form serves
                     ' ADDS_STAMP1, 2 and 3, and only the checked radio button differs. Setting
@@ -2067,7 +2052,7 @@ Namespace Adds2009
                     ' constructor. A Load handler that sets these buttons would override this
                     ' choice.
                     Fm.TypeDrawing.Checked = True
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2085,11 +2070,10 @@ Namespace Adds2009
         Public Sub ADDS_STAMP2()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmStamp
                     ' This is the same FrmStamp as ADDS_STAMP1 with a different type preselected.
                     Fm.TypeKentiku.Checked = True
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2107,11 +2091,10 @@ Namespace Adds2009
         Public Sub ADDS_STAMP3()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmStamp
                     ' ADDS_STAMPML presets the same TypeUser choice but on FrmStampML.
                     Fm.TypeUser.Checked = True
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2129,11 +2112,10 @@ Namespace Adds2009
         Public Sub ADDS_STAMPML()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmStampML
                     ' FrmStampML must keep a control named TypeUser for this line to compile.
                     Fm.TypeUser.Checked = True
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2151,13 +2133,12 @@ Namespace Adds2009
         Public Sub ADDS_STLHA()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmSteel
                     ' SelectTab(0) throws ArgumentOutOfRangeException if the form has no tab at
                     ' that index. The tab order in FrmSteel is relied on by ADDS_STLHA, ADDS_STLHB
                     ' and ADDS_STLP.
                     Fm.TabControl1.SelectTab(0)
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2175,14 +2156,13 @@ Namespace Adds2009
         Public Sub ADDS_STLHB()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmSteel
                     Fm.TabControl1.SelectTab(0)
                     ' This is the same tab as ADDS_STLHA with the rotation box preset to the text
                     ' "90". The form reads it as text, so the preset must be a string it can
                     ' parse.
                     Fm.TextBoxRotate.Text = "90"
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2200,12 +2180,11 @@ Namespace Adds2009
         Public Sub ADDS_STLP()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmSteel
                     ' Tab index 1 is the second tab. Reordering the tabs in FrmSteel changes what
                     ' this command opens.
                     Fm.TabControl1.SelectTab(1)
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
@@ -2644,12 +2623,8 @@ Namespace Adds2009
         Public Sub ADDS_Help()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                ' AcadLoc is always replaced by AddsLocation on the next line. The empty start
-                ' value only matters if that line is removed.
-                Dim AcadLoc As String = String.Empty
+                Dim AcadLoc As String = AcadReg.AddsLocation
                 Dim strPath As String
-                Dim ps As System.Diagnostics.Process
-                AcadLoc = AcadReg.AddsLocation
 
                 ' AddsLocation is joined to the file name with no separator added, so it must
                 ' already end in a path separator. For a location ending in "\Adds\" the result is
@@ -2667,7 +2642,7 @@ Namespace Adds2009
                         ' registered fails here. That failure lands in the inner catch, whose
                         ' message names the PDF, not in the outer catch, whose message names the
                         ' command.
-                        ps = System.Diagnostics.Process.Start(strPath)
+                        System.Diagnostics.Process.Start(strPath)
                     Catch ex As Autodesk.AutoCAD.Runtime.Exception
                         Message.ErrMessage(ex, "アドメニュー21ver9.pdf が開けません")
                     Catch Ex As System.Exception
@@ -2751,11 +2726,8 @@ Namespace Adds2009
         Public Sub ADDS_ScaleList()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                ' The result is set to Abort first, so it keeps that value if the dialog is never
-                ' shown.
-                Dim DlRs As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Abort
                 Using Fm As New FrmAnnotationScale
-                    DlRs = Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
+                    Autodesk.AutoCAD.ApplicationServices.Application.ShowModalDialog(Fm)
                 End Using
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
