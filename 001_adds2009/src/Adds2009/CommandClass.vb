@@ -534,9 +534,8 @@ Namespace Adds2009
         ''' </summary>
         ''' <remarks></remarks>
         <Autodesk.AutoCAD.Runtime.CommandMethod("Adds", "ADDS_LayerChange", CommandFlags.Modal)> _
-        Public Sub ADDS_AsibaChgLyr()
-            ' The command is registered as ADDS_LayerChange. The method name ADDS_AsibaChgLyr is
-            ' never seen by users, and the error text below names the command differently again.
+        Public Sub ADDS_LayerChange()
+            ' The error text below names the command differently from its registered name.
             Try
                 If ProtectCheck() = False Then Exit Sub
                 Using Fm As New FrmLayerChange
@@ -1662,13 +1661,11 @@ Namespace Adds2009
         ''' </summary>
         ''' <remarks></remarks>
         <Autodesk.AutoCAD.Runtime.CommandMethod("Adds", "ADDS_HATCHLTXT", CommandFlags.Modal)> _
-        Public Sub ADDS_HATLTXT()
-            ' The command is registered as ADDS_HATCHLTXT. AutoCAD uses the attribute name, so
-            ' users type that, not the method name.
+        Public Sub ADDS_HATCHLTXT()
             Try
                 If ProtectCheck() = False Then Exit Sub
-                ' Lower case works for the same reason. The sent name uses "hatchltxt", matching
-                ' the registered command name, not the method name ADDS_HATLTXT.
+                ' Command names are not case-sensitive on the command line, so the lower-case
+                ' name reaches the same command.
                 Tools.SendCommand("add_hatchltxt")
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
