@@ -52,25 +52,25 @@ Friend Class ComTools
 
     Friend Function GetMLeaderStyles(ByRef MLeaderStyleNames As ArrayList) As Boolean
         Dim AcadDict As Autodesk.AutoCAD.Interop.Common.AcadDictionary
-        Dim BlankArray As ArrayList
+        Dim StyleNames As ArrayList
         Dim Anobj As Autodesk.AutoCAD.Interop.Common.AcadObject
         Dim AMLeaderStyle As Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle
         Dim result As Boolean = False
         Try
-            Dim _MLeaderStyleDict As Autodesk.AutoCAD.Interop.Common.IAcadDictionaries = _acadDoc.Dictionaries
+            Dim Dictionaries As Autodesk.AutoCAD.Interop.Common.IAcadDictionaries = _acadDoc.Dictionaries
             ' If the drawing has no multileader style dictionary, Item throws and the method
             ' returns False.
-            AcadDict = _MLeaderStyleDict.Item("ACAD_MLEADERSTYLE")
-            BlankArray = New ArrayList : Dim MLeaderStyleCollection As Autodesk.AutoCAD.Interop.Common.AcadDictionary = AcadDict
-            For Each Anobj In MLeaderStyleCollection
+            AcadDict = Dictionaries.Item("ACAD_MLEADERSTYLE")
+            StyleNames = New ArrayList
+            For Each Anobj In AcadDict
                 If TypeOf Anobj Is Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle Then
                     AMLeaderStyle = CType(Anobj, Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle)
-                    BlankArray.Add(AMLeaderStyle.Name)
+                    StyleNames.Add(AMLeaderStyle.Name)
                 End If
             Next
             ' In a single-line If, the statement after the colon also belongs to Then. So when no
             ' styles are found, the caller's list is left unchanged and the method returns False.
-            If BlankArray.Count > 0 Then MLeaderStyleNames = BlankArray : result = True
+            If StyleNames.Count > 0 Then MLeaderStyleNames = StyleNames : result = True
         Catch
         Finally
         End Try
@@ -78,17 +78,15 @@ Friend Class ComTools
     End Function
 
 
-    Friend Function GetMLeaderStyleoId(ByVal MLeaderStyleName As String) As Autodesk.AutoCAD.DatabaseServices.ObjectId
+    Friend Function GetMLeaderStyleOid(ByVal MLeaderStyleName As String) As Autodesk.AutoCAD.DatabaseServices.ObjectId
         Dim AcadDict As Autodesk.AutoCAD.Interop.Common.AcadDictionary
-        Dim BlankArray As ArrayList
         Dim Anobj As Autodesk.AutoCAD.Interop.Common.AcadObject
         Dim AMLeaderStyle As Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle
         Dim result As ObjectId = New ObjectId
         Try
-            Dim _MLeaderStyleDict As Autodesk.AutoCAD.Interop.Common.IAcadDictionaries = _acadDoc.Dictionaries
-            AcadDict = _MLeaderStyleDict.Item("ACAD_MLEADERSTYLE")
-            BlankArray = New ArrayList : Dim MLeaderStyleCollection As Autodesk.AutoCAD.Interop.Common.AcadDictionary = AcadDict
-            For Each Anobj In MLeaderStyleCollection
+            Dim Dictionaries As Autodesk.AutoCAD.Interop.Common.IAcadDictionaries = _acadDoc.Dictionaries
+            AcadDict = Dictionaries.Item("ACAD_MLEADERSTYLE")
+            For Each Anobj In AcadDict
                 If TypeOf Anobj Is Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle Then
                     AMLeaderStyle = CType(Anobj, Autodesk.AutoCAD.Interop.Common.AcadMLeaderStyle)
                     ' Option Compare Text makes this name comparison case-insensitive. The first
@@ -175,10 +173,10 @@ Friend Class ComTools
             ' The viewport is turned on and model space is entered before it is made the active
             ' viewport. Only AutoCAD runtime exceptions are caught, so any other exception reaches
             ' the caller.
-            Dim AcadViewPORT As Autodesk.AutoCAD.Interop.Common.AcadPViewport = AcadNid2Oid(Oid)
-            AcadViewPORT.Display(True)
+            Dim AcadViewport As Autodesk.AutoCAD.Interop.Common.AcadPViewport = Oid2AcadObject(Oid)
+            AcadViewport.Display(True)
             _acadDoc.MSpace = True
-            _acadDoc.ActivePViewport = AcadViewPORT
+            _acadDoc.ActivePViewport = AcadViewport
             result = True
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
         End Try
@@ -187,7 +185,7 @@ Friend Class ComTools
 
     Friend Sub UpDateEnt(ByVal Oid As Autodesk.AutoCAD.DatabaseServices.ObjectId)
         Try
-            Dim AutocadEnt As Autodesk.AutoCAD.Interop.Common.AcadEntity = AcadNid2Oid(Oid)
+            Dim AutocadEnt As Autodesk.AutoCAD.Interop.Common.AcadEntity = Oid2AcadObject(Oid)
             AutocadEnt.Update()
         Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
@@ -232,7 +230,7 @@ Friend Class ComTools
                 xDataType(0) = 1001 : xDataValue(0) = AppName
                 xDataType(1) = 1000 : xDataValue(1) = CStr(vntData)
             End If
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(_ObjectId)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(_ObjectId)
             _AcadObj.SetXData(xDataType, xDataValue)
             result = True
         Catch
@@ -244,7 +242,7 @@ Friend Class ComTools
     Friend Function SetXdata(ByVal _ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByRef xDataType As Object, ByRef xDataValue As Object) As Boolean
         Dim result As Boolean = False
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(_ObjectId)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(_ObjectId)
             _AcadObj.SetXData(xDataType, xDataValue)
             result = True
         Catch
@@ -258,7 +256,7 @@ Friend Class ComTools
         Dim intLoop As Integer
         Dim ArrayData As String() = Nothing
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(_ObjectId)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(_ObjectId)
             _AcadObj.GetXData(AppName, wType, wVal)
             If Not IsNothing(wType) Then
                 xValue = CType(wVal, Object())
@@ -271,9 +269,8 @@ Friend Class ComTools
                 Next
                 Return ArrayData
             End If
-            ' This line is reached only when the object has no data for AppName, and it returns
-            ' Nothing.
-            Return CType(wType, String())
+            ' This line is reached only when the object has no data for AppName.
+            Return Nothing
         Catch
             Return Nothing
         End Try
@@ -286,7 +283,7 @@ Friend Class ComTools
     Friend Function GetXdata(ByVal _ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal AppName As String, ByRef xDataType As Object, ByRef xDataValue As Object) As Boolean
         Dim result As Boolean = False
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(_ObjectId)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(_ObjectId)
             _AcadObj.GetXData(AppName, xDataType, xDataValue)
             If Not IsNothing(xDataType) Then result = True
         Catch
@@ -301,17 +298,17 @@ Friend Class ComTools
     ''' </summary>
     Friend Function blnGetXdata(ByVal objID As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal AppName As String, ByRef ValList As Object) As Boolean
         Dim Data As Object = Nothing, xValue As String() = Nothing, [Type] As Object = Nothing
-        Dim lngCommand As Integer
+        Dim intLoop As Integer
         blnGetXdata = False
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(objID)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(objID)
             _AcadObj.GetXData(AppName, [Type], Data)
             If VarType([Type]) <> VariantType.Empty Then
                 Dim Obj As Object() = Nothing
                 Obj = CType(Data, Object())
                 ReDim xValue(UBound(Obj) - 1)
-                For lngCommand = 1 To UBound(Obj)
-                    xValue(lngCommand - 1) = Obj(lngCommand).ToString
+                For intLoop = 1 To UBound(Obj)
+                    xValue(intLoop - 1) = Obj(intLoop).ToString
                 Next
                 ValList = xValue
                 ' Data holding only the application name still returns True, with an empty
@@ -331,7 +328,7 @@ Friend Class ComTools
     Friend Function GetXdataNth(ByVal objID As Autodesk.AutoCAD.DatabaseServices.ObjectId, ByVal AppName As String, ByVal Nth As Short) As String
         Dim vntData As Object = Nothing, vntType As Object = Nothing
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(objID)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(objID)
             _AcadObj.GetXData(AppName, vntType, vntData)
             If VarType(vntType) <> VariantType.Empty Then
                 Dim Obj As Object() = CType(vntData, Object())
@@ -353,7 +350,7 @@ Friend Class ComTools
         Dim Obj2 As Object() = New Object(0) {}
         DeleteXdata = False
         Try
-            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = AcadNid2Oid(objID)
+            Dim _AcadObj As Autodesk.AutoCAD.Interop.Common.AcadObject = Oid2AcadObject(objID)
             _AcadObj.GetXData(AppName, [Type], Data)
             If VarType([Type]) <> VariantType.Empty Then
                 ' Writing back only the 1001 application name clears all data stored under that
@@ -374,10 +371,10 @@ Friend Class ComTools
     ''' text is not a whole number inside the Integer range, and every caller catches that as a
     ''' failure.
     ''' </summary>
-    Friend Function AcadNid2Oid(ByVal _ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId) As Autodesk.AutoCAD.Interop.Common.AcadObject
+    Friend Function Oid2AcadObject(ByVal _ObjectId As Autodesk.AutoCAD.DatabaseServices.ObjectId) As Autodesk.AutoCAD.Interop.Common.AcadObject
         Dim ObjectIdStr As String
         ObjectIdStr = _ObjectId.ToString.Trim("()".ToCharArray)
-        AcadNid2Oid = _acadDoc.ObjectIdToObject(CType(ObjectIdStr, Integer))
+        Oid2AcadObject = _acadDoc.ObjectIdToObject(CType(ObjectIdStr, Integer))
     End Function
 
     Friend Sub ZoomWindow(ByVal LowerLeft() As Double, ByVal UpperRight() As Double)
@@ -892,7 +889,6 @@ Friend Class ComTools
         Dim db As Database = Document.FromAcadDocument(_acadDoc).Database
         Dim tm As TransactionManager = db.TransactionManager
         Dim myT As Transaction = tm.StartTransaction()
-        Dim blockDB As New Database
         Dim result As Boolean = False
         Try
             Dim ourBlkTbl As BlockTable
@@ -904,7 +900,6 @@ Friend Class ComTools
             result = False
             myT.Abort()
         Finally
-            blockDB.Dispose()
             myT.Dispose()
         End Try
         Return result

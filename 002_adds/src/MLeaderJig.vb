@@ -62,7 +62,7 @@ Public Class MLeaderJig
         If dStyle <> String.Empty Then
             Dim dStyleID As ObjectId
             Using Com As New ComTools
-                dStyleID = Com.GetMLeaderStyleoId(dStyle)
+                dStyleID = Com.GetMLeaderStyleOid(dStyle)
             End Using
             ' A null id keeps the database default style.
             If dStyleID <> Nothing Then
