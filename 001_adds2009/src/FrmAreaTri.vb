@@ -17,7 +17,7 @@ Public Class FrmAreaTri
 
         Dim ed As Editor = Autodesk.AutoCAD.ApplicationServices.Application.DocumentManager.MdiActiveDocument.Editor
         Dim msg As String = "情報の読み込みに失敗しました"
-        Dim tHanicho As Double
+        Dim tTeihen As Double
         Try
             Dim SelectFilter(0) As TypedValue
             SelectFilter(0) = New TypedValue(DxfCode.Start, "Line")
@@ -34,8 +34,8 @@ Public Class FrmAreaTri
             sPnt = Aline.StartPoint  '始点座標を取得
             ePnt = Aline.EndPoint    '終点座標を取得
             ' For a Line the parameter runs from 0 to its length, so EndParam is the base length.
-            tHanicho = Aline.EndParam
-            TextBoxL3.Text = tHanicho
+            tTeihen = Aline.EndParam
+            TextBoxL3.Text = tTeihen
 
             '高さを指定するために，クリックを要求
             Dim oResult As PromptPointResult = ed.GetPoint("三角形の頂点の方向を指定：")
@@ -54,24 +54,24 @@ Public Class FrmAreaTri
             Dim ColorT As Autodesk.AutoCAD.Colors.Color
 
             ' The marker circle is sized from the base, so a base of 20 gives a radius of 1.
-            Radius = tHanicho * 0.05
+            Radius = tTeihen * 0.05
 
             ColorT = Autodesk.AutoCAD.Colors.Color.FromColorIndex(ColorMethod.ByAci, 1)
 
             CircleOid = adds.Tools.CreateCircle(sPnt, Radius, "", ColorT, "", 1.0, LineWeight.ByLayer)
 
             '前回実行時の文字高さを読み込み
-            Dim sTmextsize As String = AcadReg.GetEnvA("AreaTriTextH")
-            If sTmextsize = "" Then
+            Dim sTextsize As String = AcadReg.GetEnvA("AreaTriTextH")
+            If sTextsize = "" Then
                 'まだ設定がない場合はシステム変数から文字高さを求める
                 Dim dimscale, textsize As Double
                 dimscale = adds.SysVar.SysVarDouble("DimScale")
                 textsize = adds.SysVar.SysVarDouble("Textsize")
                 ' This is the text height on paper. Textsize 250 with DimScale 100 gives 2.5.
-                sTmextsize = textsize / dimscale
+                sTextsize = textsize / dimscale
             End If
 
-            TextBox1.Text = sTmextsize
+            TextBox1.Text = sTextsize
 
         Catch ex As Exception
             adds.Message.ErrMessage(ex, msg)
@@ -83,7 +83,7 @@ Public Class FrmAreaTri
 
         Try
             Dim Flag As Boolean = True
-            Dim Hensu As Double                                     '底辺
+            Dim tTeihen As Double                                   '底辺
             Dim Radius1 As Double                                   '始点側の半径=三角形の一辺
             Dim Radius2 As Double                                   '終点側の半径=三角形の一辺
             '三角関数を使って三角形を作図する
@@ -95,11 +95,11 @@ Public Class FrmAreaTri
                 Flag = False
             Else
                 '入力された長さを取得
-                Hensu = CDbl(TextBoxL3.Text)
+                tTeihen = CDbl(TextBoxL3.Text)
                 Radius1 = CDbl(TextBoxL1.Text)
                 Radius2 = CDbl(TextBoxL2.Text)
                 '底辺が残りの2辺の差以下または和以上なら，作図できない
-                If Hensu <= System.Math.Abs(Radius1 - Radius2) Or Hensu >= Radius1 + Radius2 Then
+                If tTeihen <= System.Math.Abs(Radius1 - Radius2) Or tTeihen >= Radius1 + Radius2 Then
                     msg = "入力された長さでは三角形は作図できません"
                     TextBoxL1.Text = ""
                     TextBoxL2.Text = ""
@@ -161,8 +161,8 @@ Public Class FrmAreaTri
                 angle = (New Vector2d(ePnt.X - sPnt.X, ePnt.Y - sPnt.Y)).Angle
 
                 '長さの小数桁数を取得
-                Dim tNensu As Double
-                tNensu = adds.SysVar.SysVarInteger("LUPREC")
+                Dim tKetasu As Double
+                tKetasu = adds.SysVar.SysVarInteger("LUPREC")
 
                 Dim tPnt4 As Point3d
                 Dim sPntOfText(2) As Double
@@ -172,7 +172,7 @@ Public Class FrmAreaTri
                 teihen = tAline.EndParam
 
                 '高さ
-                Dim zumen As Double
+                Dim takasa As Double
 
                 '底辺の中点の座標計算
                 tPnt4 = tAline.GetPointAtParameter(teihen / 2)
@@ -182,7 +182,7 @@ Public Class FrmAreaTri
                 sPntOfText(2) = tPnt4.Z
 
                 '角度の計算
-                angdeg = Math.Acos((-(Radius2 ^ 2) + Radius1 ^ 2 + Hensu ^ 2) / (2 * Radius1 * Hensu))
+                angdeg = Math.Acos((-(Radius2 ^ 2) + Radius1 ^ 2 + tTeihen ^ 2) / (2 * Radius1 * tTeihen))
 
                 Dim tPnt8 As Point3d
 
@@ -190,26 +190,26 @@ Public Class FrmAreaTri
                 tPnt8 = New Point3d(sPnt.X + Radius1 * Math.Cos(angdeg) * Math.Cos(angle), sPnt.Y + Radius1 * Math.Cos(angdeg) * Math.Sin(angle), 0.0)
 
                 ' Height of the triangle. In the 3-4-5 case it is √(16−10.24) = 2.4.
-                zumen = tPnt8.DistanceTo(tPnt2)
+                takasa = tPnt8.DistanceTo(tPnt2)
 
                 '数字の計算終了。
                 Dim sPntOfText2(2) As Double
-                Dim tPpnt7 As Point3d
-                tPpnt7 = New Point3d((tPnt8.X + tPnt2.X) / 2, (tPnt8.Y + tPnt2.Y) / 2, 0.0)
+                Dim tPnt7 As Point3d
+                tPnt7 = New Point3d((tPnt8.X + tPnt2.X) / 2, (tPnt8.Y + tPnt2.Y) / 2, 0.0)
 
-                sPntOfText2(0) = tPpnt7.X
-                sPntOfText2(1) = tPpnt7.Y
-                sPntOfText2(2) = tPpnt7.Z
+                sPntOfText2(0) = tPnt7.X
+                sPntOfText2(1) = tPnt7.Y
+                sPntOfText2(2) = tPnt7.Z
 
                 'LUPRECの小数桁数で丸める
-                If tNensu > 0 Then
+                If tKetasu > 0 Then
                     ' LUPREC 2 gives a factor of 100, so 2.4567 becomes 2.46.
-                    tNensu = 10 ^ tNensu
-                    teihen = Math.Round(teihen * tNensu) / tNensu
-                    zumen = Math.Round(zumen * tNensu) / tNensu
+                    tKetasu = 10 ^ tKetasu
+                    teihen = Math.Round(teihen * tKetasu) / tKetasu
+                    takasa = Math.Round(takasa * tKetasu) / tKetasu
                 Else
                     teihen = Math.Round(teihen)
-                    zumen = Math.Round(zumen)
+                    takasa = Math.Round(takasa)
                 End If
 
                 '文字を挿入
@@ -217,7 +217,7 @@ Public Class FrmAreaTri
 
                 ' The height text is turned 90° from the base and centred on the altitude's
                 ' midpoint.
-                adds.Tools.CreateText(tPpnt7, CStr(zumen), textsize, angle + Math.PI / 2, "", "", TextVerticalMode.TextBottom, TextHorizontalMode.TextCenter, sPntOfText2, bi, False, LineWeight.ByLayer)
+                adds.Tools.CreateText(tPnt7, CStr(takasa), textsize, angle + Math.PI / 2, "", "", TextVerticalMode.TextBottom, TextHorizontalMode.TextCenter, sPntOfText2, bi, False, LineWeight.ByLayer)
 
             End If
 
