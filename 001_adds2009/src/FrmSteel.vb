@@ -313,19 +313,19 @@ Public Class FrmSteel
             '子データを作成
             With XMLadds2.XmlDoc
 
-                Dim xlmElement As XmlElement
+                Dim xmlSection As XmlElement
 
                 'セクション要素を作成
-                xlmElement = .CreateElement("Section")
+                xmlSection = .CreateElement("Section")
                 ' Section becomes the root of the scratch document. That is why "/Section" finds
                 ' it below.
-                .AppendChild(xlmElement)
+                .AppendChild(xmlSection)
 
                 'セクション要素の子要素を作成
                 Dim elm As XmlElement
                 elm = .CreateElement("Name")
                 elm.AppendChild(.CreateTextNode(secname))
-                xlmElement.AppendChild(elm)
+                xmlSection.AppendChild(elm)
 
                 ' A to F come from P1 to P6, in the same order NameChanged reads them back.
                 Dim element() As String = {"A", "B", "C", "D", "E", "F"}
@@ -346,7 +346,7 @@ Public Class FrmSteel
                         Case 5
                             elm.AppendChild(.CreateTextNode(TextBoxP6.Text))
                     End Select
-                    xlmElement.AppendChild(elm)
+                    xmlSection.AppendChild(elm)
                 Next
 
                 ' These elements are written with empty text. The dialog never reads them.
@@ -355,7 +355,7 @@ Public Class FrmSteel
                 For j = 0 To 6
                     elm = .CreateElement(element2(j))
                     elm.AppendChild(.CreateTextNode(""))
-                    xlmElement.AppendChild(elm)
+                    xmlSection.AppendChild(elm)
                 Next
 
                 Dim xmlOrgElement As XmlNode
@@ -480,7 +480,6 @@ Public Class FrmSteel
     Private Sub DrawingSteel()
 
         Dim spt As New Point3d(0, 0, 0) '基準点原点
-        Dim entpt As Point3d = New Point3d
 
         ' One section is drawn per picked point. The loop ends only when a point pick fails, for
         ' example when the user cancels.
@@ -491,13 +490,13 @@ Public Class FrmSteel
             End If
 
             Dim mylayer As String
-            Dim myoname As Double
+            Dim myfillet As Double
             Dim myangle As Double
             Dim myheight As Double
-            Dim myht As Double
-            Dim myhtto As Double
-            Dim myhthf As Double
-            Dim myul As Double
+            Dim myflange As Double
+            Dim mywidth As Double
+            Dim mythick As Double
+            Dim myweb As Double
             Dim objidAry() As ObjectId
             Dim plID As ObjectId
             Dim myplpts As Point2dCollection
@@ -509,13 +508,13 @@ Public Class FrmSteel
                 Case 0 'H形鋼
                     If Me.TypeSec.Checked = True Then
                         myheight = CDbl(TextBoxP1.Text)     'パラメータ(H)　せい(mm)
-                        myhtto = CDbl(TextBoxP2.Text)       'パラメータ(B)　幅(mm)
-                        myul = CDbl(TextBoxP3.Text)         'パラメータ(t)　ウェブ厚(mm)
+                        mywidth = CDbl(TextBoxP2.Text)      'パラメータ(B)　幅(mm)
+                        myweb = CDbl(TextBoxP3.Text)        'パラメータ(t)　ウェブ厚(mm)
                         ' Half the web thickness is the offset on each side of the centre line.
                         ' For example, t = 6 puts the web faces at X ± 3.
-                        myul = myul / 2
-                        myht = CDbl(TextBoxP4.Text)         'パラメータ(tf)　フランジ厚(mm)
-                        myoname = CDbl(TextBoxP5.Text)      'パラメータ(r)　フィレット(mm)
+                        myweb = myweb / 2
+                        myflange = CDbl(TextBoxP4.Text)     'パラメータ(tf)　フランジ厚(mm)
+                        myfillet = CDbl(TextBoxP5.Text)     'パラメータ(r)　フィレット(mm)
 
                         'ポリラインポイント(下中央より)
                         myplpts = New Point2dCollection
@@ -523,70 +522,70 @@ Public Class FrmSteel
                         ' bulge indices below depend on this exact vertex order.
                         myplpts.Add(New Point2d(spt.X, spt.Y))
                         '下フランジ左
-                        myplpts.Add(New Point2d(spt.X - myhtto / 2, spt.Y))
-                        myplpts.Add(New Point2d(spt.X - myhtto / 2, spt.Y + myht))
+                        myplpts.Add(New Point2d(spt.X - mywidth / 2, spt.Y))
+                        myplpts.Add(New Point2d(spt.X - mywidth / 2, spt.Y + myflange))
                         ' Without a fillet there are 16 vertices. With one, each inner corner
                         ' becomes two vertices and the total is 20.
-                        If myoname = 0 Then
+                        If myfillet = 0 Then
                             'ウエブ左側面
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myht))
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myheight / 2))
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myheight - myht))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myflange))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myheight / 2))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myheight - myflange))
                         Else
                             'フィレットあり
-                            myplpts.Add(New Point2d(spt.X - myul - myoname, spt.Y + myht))
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myht + myoname))
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myheight / 2))
-                            myplpts.Add(New Point2d(spt.X - myul, spt.Y + myheight - myht - myoname))
-                            myplpts.Add(New Point2d(spt.X - myul - myoname, spt.Y + myheight - myht))
+                            myplpts.Add(New Point2d(spt.X - myweb - myfillet, spt.Y + myflange))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myflange + myfillet))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myheight / 2))
+                            myplpts.Add(New Point2d(spt.X - myweb, spt.Y + myheight - myflange - myfillet))
+                            myplpts.Add(New Point2d(spt.X - myweb - myfillet, spt.Y + myheight - myflange))
                         End If
                         '上フランジ
-                        myplpts.Add(New Point2d(spt.X - myhtto / 2, spt.Y + myheight - myht))
-                        myplpts.Add(New Point2d(spt.X - myhtto / 2, spt.Y + myheight))
+                        myplpts.Add(New Point2d(spt.X - mywidth / 2, spt.Y + myheight - myflange))
+                        myplpts.Add(New Point2d(spt.X - mywidth / 2, spt.Y + myheight))
                         myplpts.Add(New Point2d(spt.X, spt.Y + myheight))
-                        myplpts.Add(New Point2d(spt.X + myhtto / 2, spt.Y + myheight))
-                        myplpts.Add(New Point2d(spt.X + myhtto / 2, spt.Y + myheight - myht))
+                        myplpts.Add(New Point2d(spt.X + mywidth / 2, spt.Y + myheight))
+                        myplpts.Add(New Point2d(spt.X + mywidth / 2, spt.Y + myheight - myflange))
 
                         'ウエブ右側面
-                        If myoname = 0 Then
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myheight - myht))
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myheight / 2))
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myht))
+                        If myfillet = 0 Then
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myheight - myflange))
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myheight / 2))
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myflange))
                         Else
-                            myplpts.Add(New Point2d(spt.X + myul + myoname, spt.Y + myheight - myht))
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myheight - myht - myoname))
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myheight / 2))
-                            myplpts.Add(New Point2d(spt.X + myul, spt.Y + myht + myoname))
-                            myplpts.Add(New Point2d(spt.X + myul + myoname, spt.Y + myht))
+                            myplpts.Add(New Point2d(spt.X + myweb + myfillet, spt.Y + myheight - myflange))
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myheight - myflange - myfillet))
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myheight / 2))
+                            myplpts.Add(New Point2d(spt.X + myweb, spt.Y + myflange + myfillet))
+                            myplpts.Add(New Point2d(spt.X + myweb + myfillet, spt.Y + myflange))
                         End If
                         '下フランジ右
-                        myplpts.Add(New Point2d(spt.X + myhtto / 2, spt.Y + myht))
-                        myplpts.Add(New Point2d(spt.X + myhtto / 2, spt.Y))
+                        myplpts.Add(New Point2d(spt.X + mywidth / 2, spt.Y + myflange))
+                        myplpts.Add(New Point2d(spt.X + mywidth / 2, spt.Y))
 
                         ' Chooses the anchor point on the section's bounding box. The section is
                         ' later moved so this point lands on the picked point.
                         Select Case True
                             Case RadioButtonTL.Checked
-                                mypt = New Point3d(spt.X - myhtto / 2, spt.Y + myheight, spt.Z)
+                                mypt = New Point3d(spt.X - mywidth / 2, spt.Y + myheight, spt.Z)
                             Case RadioButtonTC.Checked '上中
                                 mypt = New Point3d(spt.X, spt.Y + myheight, spt.Z)
                             Case RadioButtonTR.Checked
-                                mypt = New Point3d(spt.X + myhtto / 2, spt.Y + myheight, spt.Z)
+                                mypt = New Point3d(spt.X + mywidth / 2, spt.Y + myheight, spt.Z)
                             Case RadioButtonML.Checked
-                                mypt = New Point3d(spt.X - myhtto / 2, spt.Y + myheight / 2, spt.Z)
+                                mypt = New Point3d(spt.X - mywidth / 2, spt.Y + myheight / 2, spt.Z)
                             Case RadioButtonMC.Checked '中央
                                 mypt = New Point3d(spt.X, spt.Y + myheight / 2, spt.Z)
                             Case RadioButtonMR.Checked
-                                mypt = New Point3d(spt.X + myhtto / 2, spt.Y + myheight / 2, spt.Z)
+                                mypt = New Point3d(spt.X + mywidth / 2, spt.Y + myheight / 2, spt.Z)
                             Case RadioButtonBL.Checked
-                                mypt = New Point3d(spt.X - myhtto / 2, spt.Y, spt.Z)
+                                mypt = New Point3d(spt.X - mywidth / 2, spt.Y, spt.Z)
                             Case RadioButtonBC.Checked '下中
                                 mypt = spt
                             Case RadioButtonBR.Checked
-                                mypt = New Point3d(spt.X + myhtto / 2, spt.Y, spt.Z)
+                                mypt = New Point3d(spt.X + mywidth / 2, spt.Y, spt.Z)
                         End Select
                         plID = New ObjectId()
-                        If myoname > 0 Then
+                        If myfillet > 0 Then
                             Dim myblg As DoubleCollection = New DoubleCollection
                             ' A bulge is tan(included angle / 4). So tan(22.5°) ≈ 0.4142 makes
                             ' each fillet a 90° arc.
@@ -607,7 +606,7 @@ Public Class FrmSteel
                         '基準点
                         Dim kijunpt As New Point3d(spt.X, spt.Y + myheight / 2, spt.Z)
                         Dim defLayer As String = "Defpoints"
-                        Call GetLayer(defLayer, CType(7, Short))
+                        Call GetLayer(defLayer, 7)
                         mypntID = CreatePoint(kijunpt, defLayer, Nothing)
 
                         ' Moves from the anchor to the picked point. For example, with BL and B =
@@ -633,39 +632,39 @@ Public Class FrmSteel
                     End If
 
                 Case 1 '鋼管
-                    myhtto = CDbl(TextBoxP1.Text)       'パラメータ　外径(mm)
-                    myhthf = CDbl(TextBoxP2.Text)       'パラメータ(t)　肉厚(mm)
+                    mywidth = CDbl(TextBoxP1.Text)      'パラメータ　外径(mm)
+                    mythick = CDbl(TextBoxP2.Text)      'パラメータ(t)　肉厚(mm)
 
                     ' Anchors for the pipe are offset by the radius from the centre. MC uses the
                     ' centre itself.
                     Select Case True
                         Case RadioButtonTL.Checked
-                            mypt = New Point3d(spt.X - myhtto / 2, spt.Y + myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X - mywidth / 2, spt.Y + mywidth / 2, spt.Z)
                         Case RadioButtonTC.Checked '上中
-                            mypt = New Point3d(spt.X, spt.Y + myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X, spt.Y + mywidth / 2, spt.Z)
                         Case RadioButtonTR.Checked
-                            mypt = New Point3d(spt.X + myhtto / 2, spt.Y + myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X + mywidth / 2, spt.Y + mywidth / 2, spt.Z)
                         Case RadioButtonML.Checked
-                            mypt = New Point3d(spt.X - myhtto / 2, spt.Y, spt.Z)
+                            mypt = New Point3d(spt.X - mywidth / 2, spt.Y, spt.Z)
                         Case RadioButtonMC.Checked '中央
                             mypt = spt
                         Case RadioButtonMR.Checked
-                            mypt = New Point3d(spt.X + myhtto / 2, spt.Y, spt.Z)
+                            mypt = New Point3d(spt.X + mywidth / 2, spt.Y, spt.Z)
                         Case RadioButtonBL.Checked
-                            mypt = New Point3d(spt.X - myhtto / 2, spt.Y - myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X - mywidth / 2, spt.Y - mywidth / 2, spt.Z)
                         Case RadioButtonBC.Checked '下中
-                            mypt = New Point3d(spt.X, spt.Y - myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X, spt.Y - mywidth / 2, spt.Z)
                         Case RadioButtonBR.Checked '下右
-                            mypt = New Point3d(spt.X + myhtto / 2, spt.Y - myhtto / 2, spt.Z)
+                            mypt = New Point3d(spt.X + mywidth / 2, spt.Y - mywidth / 2, spt.Z)
                     End Select
 
                     '外円・内円
                     Dim plIDa, plIDi As ObjectId
                     ' Circles are centred on the picked point, then moved. The pipe is neither
                     ' rotated nor grouped.
-                    plIDa = CreateCircle(spt, myhtto / 2, mylayer, Nothing, "", 1, LineWeight.ByLayer)
+                    plIDa = CreateCircle(spt, mywidth / 2, mylayer, Nothing, "", 1, LineWeight.ByLayer)
                     ' The inner radius is D/2 - t. For example, D = 114.3 and t = 4.5 give 52.65.
-                    plIDi = CreateCircle(spt, myhtto / 2 - myhthf, mylayer, Nothing, "", 1, LineWeight.ByLayer)
+                    plIDi = CreateCircle(spt, mywidth / 2 - mythick, mylayer, Nothing, "", 1, LineWeight.ByLayer)
 
                     ' For example, with TL the circles shift +D/2 in X and -D/2 in Y, so the
                     ' top-left of the bounding square lands on the pick.
@@ -681,7 +680,7 @@ Public Class FrmSteel
     '文字の作図
     Private Sub DrawingText()
 
-        Dim forname As String = ComboBoxName.Text
+        Dim secname As String = ComboBoxName.Text
         Dim mylayer As String = ComboBoxLyr.Text
         Dim mystyle As String = ComboBoxTxt.Text
         Dim pt1, pt2 As New Point3d
@@ -704,8 +703,8 @@ Public Class FrmSteel
             Dim vctr As New Vector2d(pt2.X - pt1.X, pt2.Y - pt1.Y)
             ' Vector2d.Angle is in radians from the X axis. For example, pt2 - pt1 = (1, 1) gives
             ' π/4.
-            Dim mydb As Double = vctr.Angle
-            CreateText(pt1, forname, 0, mydb, mylayer, mystyle, TextVerticalMode.TextBase, TextHorizontalMode.TextLeft, Nothing, myFlag, False, LineWeight.ByLayer)
+            Dim myangle As Double = vctr.Angle
+            CreateText(pt1, secname, 0, myangle, mylayer, mystyle, TextVerticalMode.TextBase, TextHorizontalMode.TextLeft, Nothing, myFlag, False, LineWeight.ByLayer)
 
         Loop
 
@@ -714,20 +713,20 @@ Public Class FrmSteel
     '引出線の作図
     Private Sub DrawingLeader()
 
-        Dim forname As String = ComboBoxName.Text
+        Dim secname As String = ComboBoxName.Text
         Dim mylayer, ldrname As String
         Dim myLdrStyle As MLeaderStyle
-        Dim mytextstyle As Autodesk.AutoCAD.Colors.Color
+        Dim mytextcolor As Autodesk.AutoCAD.Colors.Color
         Dim pt1, pt2, pt3 As New Point3d
 
         mylayer = ComboBoxLyr.Text
         ldrname = ComboBoxLdr.Text
         myLdrStyle = getMLeaderStyle2(ldrname)
-        mytextstyle = Nothing
+        mytextcolor = Nothing
         ' The text colour comes from the leader style when it is found. Otherwise Nothing is
         ' passed.
         If Not myLdrStyle = Nothing Then
-            mytextstyle = myLdrStyle.TextColor
+            mytextcolor = myLdrStyle.TextColor
         End If
 
         Dim myFlag As Boolean = False
@@ -735,7 +734,7 @@ Public Class FrmSteel
 
         ' The jig returns a null id when the user cancels, which ends the loop.
         Do
-            If CreateMLeaderJig(forname, ldrname, 0, mylayer, Nothing, mytextstyle, "", 1, LineWeight.ByLayer, myFlag, IsPaperSpace()).IsNull Then
+            If CreateMLeaderJig(secname, ldrname, 0, mylayer, Nothing, mytextcolor, "", 1, LineWeight.ByLayer, myFlag, IsPaperSpace()).IsNull Then
                 Exit Do
             End If
         Loop
