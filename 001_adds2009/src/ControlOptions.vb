@@ -338,7 +338,7 @@ Public Partial Class ControlOptions
             '文字スタイル
             Dim styleName As String = adds.SysVar.SysVarString("TEXTSTYLE")
             If adds.Tools.getTextStyleAnno(styleName) <> FlgAnno Then
-                adds.Tools.SetTextStyleAnno(styleName, (FlgAnno))
+                adds.Tools.SetTextStyleAnno(styleName, FlgAnno)
             End If
             '寸法スタイル
             Dim dimStyleName As String = adds.SysVar.SysVarString("DIMSTYLE")

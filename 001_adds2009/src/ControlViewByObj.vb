@@ -41,7 +41,7 @@ Public Class ControlViewByObj
     End Sub
 
     Private Sub CheckBoxEnts_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxEnts.CheckedChanged
-        CheckBoxLines.Checked = CheckBoxEnts.Checked()
+        CheckBoxLines.Checked = CheckBoxEnts.Checked
         CheckBoxArcs.Checked = CheckBoxEnts.Checked
         CheckBoxPoint.Checked = CheckBoxEnts.Checked
         CheckBoxAno.Checked = CheckBoxEnts.Checked

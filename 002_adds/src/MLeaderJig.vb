@@ -80,9 +80,9 @@ Public Class MLeaderJig
             MLD.Color = Color
         End If
         If LineTypeName <> String.Empty Then
-            Dim lintypeid As ObjectId = Tools.GetLineType(LineTypeName)
-            If Not IsNothing(lintypeid) Then
-                MLD.LinetypeId = lintypeid
+            Dim linetypeID As ObjectId = Tools.GetLineType(LineTypeName)
+            If Not IsNothing(linetypeID) Then
+                MLD.LinetypeId = linetypeID
             End If
         End If
         ' Always set, so leaving the argument out gives a scale of 1.0.
@@ -141,7 +141,6 @@ Public Class MLeaderJig
     End Function
 
     Protected Overrides Function Update() As Boolean
-        Dim res As Boolean = True
         '点を追加後にリーダー自身の文字位置を設定
         Try
             ' Before the first pick there is no leader line to move.
@@ -160,13 +159,11 @@ Public Class MLeaderJig
             End If
 
         Catch ex As System.Exception
-            Dim doc As Document
-            doc = Application.DocumentManager.MdiActiveDocument
-            doc.Editor.WriteMessage(ControlChars.Lf & "エラー: " & ex.Message)
+            Application.DocumentManager.MdiActiveDocument.Editor.WriteMessage(ControlChars.Lf & "エラー: " & ex.Message)
             Return False
         End Try
 
-        Return res
+        Return True
     End Function
 
     ''' <summary>

@@ -63,22 +63,22 @@ Public Class Message
     End Sub
 
     Public Shared Sub ErrMessage(ex As Exception, Optional Msg As String = "")
-        Dim msgfomat As String = "（エラー）"
+        Dim msgformat As String = "（エラー）"
 
         ' With no message of its own, the exception's message is printed.
         If Len(Msg) = 0 Then Msg = ex.Message
         If Len(Msg) > 0 Then
-            msgfomat = msgfomat & Msg & ControlChars.CrLf
-            AcadMessage(msgfomat)
+            msgformat = msgformat & Msg & ControlChars.CrLf
+            AcadMessage(msgformat)
         End If
     End Sub
 
     Public Shared Sub ErrMessage(Optional Msg As String = "")
-        Dim msgfomat As String = "（エラー）"
+        Dim msgformat As String = "（エラー）"
 
         If Len(Msg) > 0 Then
-            msgfomat = msgfomat & Msg & ControlChars.CrLf
-            AcadMessage(msgfomat)
+            msgformat = msgformat & Msg & ControlChars.CrLf
+            AcadMessage(msgformat)
         End If
     End Sub
 End Class
