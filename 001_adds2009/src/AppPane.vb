@@ -100,24 +100,22 @@ Public Class AppPane
 
         Try
 
-            Dim ret As Boolean = False
-
             ' _pushed holds the state seen at the last Refresh, so a click reverses that state
             ' even if isolation changed since.
             If _pushed Then
 
                 '隔離解除
-                ret = IsolateView.AddsUnIsolateObjects()
+                IsolateView.AddsUnIsolateObjects()
 
             Else
 
                 '隔離する前処理
-                ret = IsolateView.AddsIsolateObjects()
+                IsolateView.AddsIsolateObjects()
 
             End If
 
             ' Refresh re-reads the isolation state, so the button shows the actual outcome
-            ' whatever ret holds.
+            ' whatever the call returned.
             Refresh()
 
             'コマンド入力欄にメッセージだす
