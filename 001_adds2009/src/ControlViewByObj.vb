@@ -215,7 +215,6 @@ Public Class ControlViewByObj
             OthersList.Clear()
             Dim acBlkTbl As BlockTable = acTransMgr.GetObject(acCurDb.BlockTableId, OpenMode.ForRead)
             Dim acBlkTblRec As BlockTableRecord = acTransMgr.GetObject(acBlkTbl(BlockTableRecord.ModelSpace), OpenMode.ForRead, False)
-            Dim acEnt As Entity
             Dim dbObj As DBObject
             For Each acObjId As ObjectId In acBlkTblRec
                 dbObj = acTransMgr.GetObject(acObjId, OpenMode.ForRead, False, False)
